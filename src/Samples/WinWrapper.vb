@@ -7,7 +7,7 @@ Public Class WinWrapper
 
     Public ReadOnly Property Handle() As System.IntPtr Implements System.Windows.Forms.IWin32Window.Handle
         Get
-            Return (New System.IntPtr(DTE.MainWindow.HWnd))
+            Return (DTE.MainWindow.HWnd)
         End Get
     End Property
 End Class

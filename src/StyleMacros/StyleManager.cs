@@ -334,7 +334,7 @@ namespace StyleMacros
 			/// </summary>
 			public virtual IntPtr Handle {
 				get {
-					IntPtr functionReturnValue = new IntPtr(_ApplicationObjects.DTE.MainWindow.HWnd);
+					IntPtr functionReturnValue = _ApplicationObjects.DTE.MainWindow.HWnd;
 					
 					return functionReturnValue;
 				}

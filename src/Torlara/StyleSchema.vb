@@ -138,7 +138,7 @@ Public Module StyleManager
         Public Sub SaveToFile(ByVal filename As String)
             If filename Is "" Then Return
 
-            Dim writer As New XmlTextWriter(filename, Text.Encoding.UTF8)
+            Dim writer As New XmlTextWriter(filename, System.Text.Encoding.UTF8)
             ' Passing True writes standalone="yes" in the XML declaration.
             writer.WriteStartDocument(True)
             writer.WriteStartElement("Styles")
@@ -314,7 +314,7 @@ Public Module StyleManager
             Get
                 ' The main window handle becomes the dialog owner, which keeps the dialog modal to
                 ' the IDE.
-                Return New IntPtr(_ApplicationObjects.DTE.MainWindow.HWnd)
+                Return _ApplicationObjects.DTE.MainWindow.HWnd
             End Get
         End Property
     End Class

@@ -23,11 +23,11 @@ Public Class _Startup
     Public m_Handle As System.IntPtr
     Public m_VBHost As VBReference.HostServices
 
-    Public Sub SetSite(ByVal o As Microsoft.Vsa.IVsaSite) Implements Microsoft.VisualBasic.CompilerServices.IVbHost.SetSite
+    Public Sub SetSite(ByVal o As Microsoft.Vsa.IVsaSite)
         m_pSite = o
     End Sub
 
-    Public Sub SetTitle(ByVal str As String) Implements Microsoft.VisualBasic.CompilerServices.IVbHost.SetTitle
+    Public Sub SetTitle(ByVal str As String)
         m_strTitle = str
     End Sub
 
@@ -35,7 +35,7 @@ Public Class _Startup
     ''' Registers this instance as the runtime's host. Until this runs, GetParentWindow and
     ''' GetWindowTitle are not consulted.
     ''' </summary>
-    Public Sub PushVBHostIntoLibrary() Implements Microsoft.VisualBasic.CompilerServices.IVbHost.PushVBHostIntoLibrary
+    Public Sub PushVBHostIntoLibrary()
         m_VBHost = New VBReference.HostServices()
         VBReference.HostServices.VBHost = Me
     End Sub

@@ -1,0 +1,178 @@
+Imports System.Windows.Forms
+
+' The IDE stand-in's state: its main form, the DTE and what it holds, and what it prints at exit.
+Public Module Ide
+    Public Const RegistryRoot As String = "Software\Microsoft\VisualStudio\9.0"
+    Public MainForm As Form
+    Public MainWindow As Window
+    Public Dte As DTE
+    Public MacrosIde As DTE
+    Public DocumentList As List(Of Document)
+    Public WindowList As List(Of Window)
+    Public ActiveDocument As Document
+    Public OutputWindow As OutputWindow
+    Public CommandWindow As CommandWindow
+    Public StatusBar As StatusBar
+    Public Globals As Globals
+    Public UndoContext As UndoContext
+    Public Find As Find2
+    Public WindowConfigurations As WindowConfigurations
+    Public Outlined As List(Of String)
+    Public Tasks As List(Of String)
+    Public Printed As System.Text.StringBuilder
+    Public Settings As List(Of String)
+    ''' <summary>Answers for the dialogs a macro opens, in order; with none queued, devenv reads
+    ''' each answer from standard input.</summary>
+    Public Answers As New Queue(Of String)
+    Private activeWin As Window
+    Private dialogTimer As Timer
+
+    ''' <summary>Makes the IDE afresh: main form, DTE, tool windows and options.</summary>
+    Public Sub Start()
+        If MainForm IsNot Nothing Then MainForm.Dispose()
+        MainForm = New Form() With {.Text = "Microsoft Visual Studio"}
+        MainForm.CreateControl()
+        MainWindow = New Window("Microsoft Visual Studio", "{00000000-0000-0000-0000-000000000000}", Nothing)
+        DocumentList = New List(Of Document)
+        OutputWindow = New OutputWindow()
+        CommandWindow = New CommandWindow()
+        StatusBar = New StatusBar()
+        Globals = New Globals()
+        UndoContext = New UndoContext()
+        Outlined = New List(Of String)
+        Tasks = New List(Of String)
+        Printed = New System.Text.StringBuilder()
+        Settings = New List(Of String)
+        WindowList = New List(Of Window) From {
+            New Window("Output", EnvDTE.Constants.vsWindowKindOutput, Function() OutputWindow),
+            New Window("Command Window", EnvDTE.Constants.vsWindowKindCommandWindow, Function() CommandWindow),
+            New Window("Solution Explorer", EnvDTE.Constants.vsWindowKindSolutionExplorer, Function() UIHierarchy.ForSolution()),
+            New Window("Macro Explorer", EnvDTE.Constants.vsWindowKindMacroExplorer, Function() UIHierarchy.ForMacros()),
+            New Window("Task List", EnvDTE.Constants.vsWindowKindTaskList, Nothing),
+            New Window("Properties", EnvDTE.Constants.vsWindowKindProperties, Nothing)}
+        activeWin = Nothing
+        ActiveDocument = Nothing
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegistryRoot).Close()
+        Dte = New DTE(New Solution())
+        MacrosIde = New DTE(Solution.MacroProjects())
+        Find = New Find2()
+        WindowConfigurations = New WindowConfigurations()
+        Macros.Reset()
+        dialogTimer = New Timer() With {.Interval = 100}
+        AddHandler dialogTimer.Tick, AddressOf AnswerDialogs
+        dialogTimer.Start()
+    End Sub
+
+    Public Property ActiveWindow() As Window
+        Get
+            Return activeWin
+        End Get
+        Set(ByVal value As Window)
+            activeWin = value
+            If value IsNot Nothing AndAlso value.DocumentWindow IsNot Nothing Then ActiveDocument = value.DocumentWindow
+        End Set
+    End Property
+
+    ''' <summary>Opens a file as a text document, the active one, caret at line 1, column 1.</summary>
+    Public Function OpenFile(ByVal path As String) As Document
+        Dim full As String = System.IO.Path.GetFullPath(path)
+        Dim doc As Document = DocumentList.FirstOrDefault(Function(d) d.FullName = full)
+        If doc Is Nothing Then
+            doc = New Document(full, If(System.IO.File.Exists(full), System.IO.File.ReadAllText(full), ""))
+            AddDocument(doc)
+        End If
+        doc.Activate()
+        Return doc
+    End Function
+
+    Public Sub AddDocument(ByVal doc As Document)
+        DocumentList.Add(doc)
+        WindowList.Add(doc.Window)
+        doc.Activate()
+    End Sub
+
+    ''' <summary>Loads a project file into the solution, the project selected in Solution Explorer.</summary>
+    Public Sub LoadProject(ByVal path As String)
+        Dte.SolutionObject.AddProject(System.IO.Path.GetFullPath(path))
+    End Sub
+
+    ''' <summary>Records an option or window setting changed in the run.</summary>
+    Public Sub Setting(ByVal name As String, ByVal value As Object)
+        Settings.Add(name & " = " & Convert.ToString(value, Globalization.CultureInfo.InvariantCulture))
+    End Sub
+
+    Public Sub Shutdown()
+        dialogTimer.Stop()
+        Macros.ShutdownAll()
+    End Sub
+
+    ''' <summary>The IDE's macro error for an exception a macro threw.</summary>
+    Public Function Describe(ByVal ex As Exception) As String
+        While TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing
+            ex = ex.InnerException
+        End While
+        Return "Macro error: " & ex.Message
+    End Function
+
+    ''' <summary>What the IDE would be showing, each part under a header line.</summary>
+    Public Function Report() As String
+        Dim out As New System.Text.StringBuilder()
+        For Each doc As Document In DocumentList.Where(Function(d) d.TextDocument.Buffer.Edited)
+            Section(out, "Document " & doc.FullName, doc.TextDocument.Buffer.Text)
+        Next
+        For Each pane As OutputWindowPane In OutputWindow.Panes.List
+            Section(out, "Output pane " & pane.Name, pane.Text.ToString())
+        Next
+        If CommandWindow.Text.Length > 0 Then Section(out, "Command Window", CommandWindow.Text.ToString())
+        If Tasks.Count > 0 Then Section(out, "Task List", String.Join(Environment.NewLine, Tasks))
+        If Printed.Length > 0 Then Section(out, "Printed", Printed.ToString())
+        If Outlined.Count > 0 Then Section(out, "Outlined", String.Join(Environment.NewLine, Outlined))
+        For Each doc As Document In DocumentList.Where(Function(d) d.TextDocument.TopLine > 0)
+            Section(out, "Top line " & doc.Name, doc.TextDocument.TopLine.ToString())
+        Next
+        If StatusBar.Text <> "" Then Section(out, "Status bar", StatusBar.Text)
+        If Settings.Count > 0 Then Section(out, "Settings changed", String.Join(Environment.NewLine, Settings))
+        Return out.ToString()
+    End Function
+
+    Private Sub Section(ByVal out As System.Text.StringBuilder, ByVal header As String, ByVal text As String)
+        out.AppendLine("=== " & header & " ===")
+        out.Append(text)
+        If Not text.EndsWith(vbLf) AndAlso Not text.EndsWith(vbCr) Then out.AppendLine()
+    End Sub
+
+    ''' <summary>Shows each dialog a macro opens on standard output and answers it: an answer that
+    ''' names a button presses it; any other text goes into the dialog's first text field and
+    ''' presses its accept button; no answer at all cancels the dialog.</summary>
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If dialog Is MainForm OrElse Not dialog.Visible OrElse dialog.Tag Is "answered" Then Continue For
+            dialog.Tag = "answered"
+            Dim controls As List(Of Control) = AllControls(dialog)
+            Console.WriteLine("[dialog] " & dialog.Text & ": " & String.Join(" | ", controls.Where(Function(c) TypeOf c Is Label AndAlso c.Text <> "").Select(Function(c) c.Text)))
+            Dim answer As String = If(Answers.Count > 0, Answers.Dequeue(), Console.In.ReadLine())
+            Console.WriteLine("[answer] " & answer)
+            Dim buttons As List(Of Button) = controls.OfType(Of Button)().ToList()
+            Dim named As Button = buttons.FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), answer, StringComparison.OrdinalIgnoreCase))
+            If answer Is Nothing Then
+                dialog.DialogResult = DialogResult.Cancel
+            ElseIf named IsNot Nothing Then
+                named.PerformClick()
+            Else
+                Dim field As Control = controls.FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                If field IsNot Nothing Then field.Text = answer
+                Dim accept As IButtonControl = If(dialog.AcceptButton, buttons.FirstOrDefault(Function(b) {"OK", "Open", "Save"}.Contains(b.Text.Replace("&", ""))))
+                If accept IsNot Nothing Then accept.PerformClick() Else dialog.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    Private Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim list As New List(Of Control)
+        For Each c As Control In parent.Controls
+            list.Add(c)
+            list.AddRange(AllControls(c))
+        Next
+        Return list
+    End Function
+End Module

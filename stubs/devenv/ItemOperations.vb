@@ -1,0 +1,42 @@
+Partial Public Class ItemOperations
+    Implements EnvDTE.ItemOperations
+
+    Public Function OpenFile(ByVal FileName As String, Optional ByVal ViewKind As String = "{00000000-0000-0000-0000-000000000000}") As EnvDTE.Window Implements EnvDTE.ItemOperations.OpenFile
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function NewFile(Optional ByVal [Item] As String = "General\Text File", Optional ByVal [Name] As String = "", Optional ByVal ViewKind As String = "{00000000-0000-0000-0000-000000000000}") As EnvDTE.Window Implements EnvDTE.ItemOperations.NewFile
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function IsFileOpen(ByVal FileName As String, Optional ByVal ViewKind As String = "{FFFFFFFF-FFFF-FFFF-FFFF-FFFFFFFFFFFF}") As Boolean Implements EnvDTE.ItemOperations.IsFileOpen
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function AddExistingItem(ByVal FileName As String) As EnvDTE.ProjectItem Implements EnvDTE.ItemOperations.AddExistingItem
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function Navigate(Optional ByVal URL As String = "", Optional ByVal Options As EnvDTE.vsNavigateOptions = EnvDTE.vsNavigateOptions.vsNavigateOptionsDefault) As EnvDTE.Window Implements EnvDTE.ItemOperations.Navigate
+        Throw New NotImplementedException()
+    End Function
+
+    Public ReadOnly Property DTE() As EnvDTE.DTE Implements EnvDTE.ItemOperations.DTE
+        Get
+            Throw New NotImplementedException()
+        End Get
+    End Property
+
+    Public ReadOnly Property [Parent]() As EnvDTE.DTE Implements EnvDTE.ItemOperations.[Parent]
+        Get
+            Throw New NotImplementedException()
+        End Get
+    End Property
+
+    Public ReadOnly Property PromptToSave() As EnvDTE.vsPromptResult Implements EnvDTE.ItemOperations.PromptToSave
+        Get
+            Throw New NotImplementedException()
+        End Get
+    End Property
+
+End Class

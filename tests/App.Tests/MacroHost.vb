@@ -1,0 +1,35 @@
+' Test helper: starts the IDE stand-in afresh, opens files made in a folder of the test's own, and
+' runs commands and macros through DTE.ExecuteCommand as devenv does.
+Public Module MacroHost
+    Public Folder As String
+
+    ''' <summary>A fresh IDE with a new empty working folder.</summary>
+    Public Sub StartIde()
+        Folder = Path.Combine(Path.GetTempPath(), "macrotest-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Devenv.Ide.Start()
+    End Sub
+
+    ''' <summary>Writes a file into the folder and opens it, caret at line 1, column 1.</summary>
+    Public Function Open(ByVal name As String, ByVal text As String) As Devenv.Document
+        File.WriteAllText(Path.Combine(Folder, name), text)
+        Return Devenv.Ide.OpenFile(Path.Combine(Folder, name))
+    End Function
+
+    ''' <summary>Runs each command ("Name args"), answering the dialogs with answers in order.</summary>
+    Public Sub Run(ByVal command As String, ByVal ParamArray answers As String())
+        For Each answer As String In answers
+            Devenv.Ide.Answers.Enqueue(answer)
+        Next
+        Dim space As Integer = command.IndexOf(" "c)
+        If space < 0 Then
+            Devenv.Ide.Dte.ExecuteCommand(command)
+        Else
+            Devenv.Ide.Dte.ExecuteCommand(command.Substring(0, space), command.Substring(space + 1))
+        End If
+    End Sub
+
+    Public Function Text(ByVal doc As Devenv.Document) As String
+        Return doc.TextDocument.Buffer.Text
+    End Function
+End Module
