@@ -149,7 +149,9 @@ Public Module Ide
             If dialog Is MainForm OrElse Not dialog.Visible OrElse dialog.Tag Is "answered" Then Continue For
             dialog.Tag = "answered"
             Dim controls As List(Of Control) = AllControls(dialog)
-            Console.WriteLine("[dialog] " & dialog.Text & ": " & String.Join(" | ", controls.Where(Function(c) TypeOf c Is Label AndAlso c.Text <> "").Select(Function(c) c.Text)))
+            ' Mono's message box draws its text itself, kept in a private field, rather than in a Label.
+            Dim message As Reflection.FieldInfo = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Console.WriteLine("[dialog] " & dialog.Text & ": " & String.Join(" | ", controls.Where(Function(c) TypeOf c Is Label AndAlso c.Text <> "").Select(Function(c) c.Text)) & If(message Is Nothing, "", message.GetValue(dialog)))
             Dim answer As String = If(Answers.Count > 0, Answers.Dequeue(), Console.In.ReadLine())
             Console.WriteLine("[answer] " & answer)
             Dim buttons As List(Of Button) = controls.OfType(Of Button)().ToList()
@@ -157,12 +159,15 @@ Public Module Ide
             If answer Is Nothing Then
                 dialog.DialogResult = DialogResult.Cancel
             ElseIf named IsNot Nothing Then
-                named.PerformClick()
+                ' Pressed after this tick returns, so a dialog the press opens is answered too.
+                dialog.BeginInvoke(New MethodInvoker(AddressOf named.PerformClick))
             Else
-                Dim field As Control = controls.FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                ' An editable field first: a file dialog's file type list comes before its file name box.
+                Dim fields As List(Of Control) = controls.Where(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).ToList()
+                Dim field As Control = If(fields.FirstOrDefault(Function(c) Not TypeOf c Is ComboBox OrElse CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList), fields.FirstOrDefault())
                 If field IsNot Nothing Then field.Text = answer
                 Dim accept As IButtonControl = If(dialog.AcceptButton, buttons.FirstOrDefault(Function(b) {"OK", "Open", "Save"}.Contains(b.Text.Replace("&", ""))))
-                If accept IsNot Nothing Then accept.PerformClick() Else dialog.DialogResult = DialogResult.OK
+                If accept IsNot Nothing Then dialog.BeginInvoke(New MethodInvoker(AddressOf accept.PerformClick)) Else dialog.DialogResult = DialogResult.OK
             End If
         Next
     End Sub
