@@ -121,7 +121,8 @@ Public Module Ide
             Section(out, "Document " & doc.FullName, doc.TextDocument.Buffer.Text)
         Next
         For Each pane As OutputWindowPane In OutputWindow.Panes.List
-            Section(out, "Output pane " & pane.Name, pane.Text.ToString())
+            ' The Output window shows a lone CR as a line break.
+            Section(out, "Output pane " & pane.Name, System.Text.RegularExpressions.Regex.Replace(pane.Text.ToString(), "\r(?!\n)", vbLf))
         Next
         If CommandWindow.Text.Length > 0 Then Section(out, "Command Window", CommandWindow.Text.ToString())
         If Tasks.Count > 0 Then Section(out, "Task List", String.Join(Environment.NewLine, Tasks))

@@ -3,7 +3,8 @@
  * - Loaded with LD_PRELOAD, it gives the file calls Mono makes the Windows path handling that Mono 6
  *   no longer has (MONO_IOMAP is gone): in a path with a backslash each '\' is a '/', and a drive
  *   path "X:\..." names the folder "X:" in the run's working folder, WINDRIVES (set to the first
- *   process's working folder when unset); a drive path or a rooted one ("\dir\...") drops the folder
+ *   process's working folder when unset), as does "X:/...\" (Mono turns all but the last '\' of a
+ *   child's working folder); a drive path or a rooted one ("\dir\...") drops the folder
  *   that Mono put before it to make it full. Other paths are left alone. */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -41,7 +42,7 @@ static const char *winpath(const char *p, char *buf)
     if (!p || !strchr(p, '\\') || strlen(p) >= PATH_MAX / 2)
         return p;
     for (i = 0; p[i]; i++)
-        if ((i == 0 || p[i - 1] == '/') && (p[i] == '\\' || (isalpha((unsigned char)p[i]) && p[i + 1] == ':' && p[i + 2] == '\\')))
+        if ((i == 0 || p[i - 1] == '/') && (p[i] == '\\' || (isalpha((unsigned char)p[i]) && p[i + 1] == ':' && (p[i + 2] == '\\' || (i == 0 && p[i + 2] == '/')))))
             break;
     buf[0] = 0;
     if (!p[i])
