@@ -5,6 +5,11 @@ Public Class ProjectItem
 
     Public ReadOnly FileName As String
     Public OpenDocument As Document
+    ''' <summary>The name shown, where it is not the file name (a macro project's item).</summary>
+    Public ItemName As String
+    Public Project As Project
+    ''' <summary>The collection that holds the item, and a folder's own items.</summary>
+    Public Owner, Items As ProjectItems
 
     Public Sub New(ByVal fileName As String)
         Me.FileName = fileName
@@ -18,7 +23,7 @@ Public Class ProjectItem
 
     Public Property [Name]() As String Implements EnvDTE.ProjectItem.[Name]
         Get
-            Return System.IO.Path.GetFileName(FileName)
+            Return If(ItemName, System.IO.Path.GetFileName(FileName.TrimEnd(System.IO.Path.DirectorySeparatorChar)))
         End Get
         Set(ByVal value As String)
             Throw New NotImplementedException()
@@ -31,12 +36,57 @@ Public Class ProjectItem
         End Get
     End Property
 
-    ''' <summary>The code model of the item's text: its open document's, else the file's.</summary>
+    ''' <summary>The code model of the item's text, in its document (opened if it is not).</summary>
     Public ReadOnly Property FileCodeModel() As EnvDTE.FileCodeModel Implements EnvDTE.ProjectItem.FileCodeModel
         Get
-            Dim doc As Document = If(OpenDocument, Ide.DocumentList.FirstOrDefault(Function(d) d.FullName = FileName))
-            If doc Is Nothing Then doc = New Document(FileName, System.IO.File.ReadAllText(FileName))
-            Return New FileCodeModel(doc)
+            Return New FileCodeModel(Load())
+        End Get
+    End Property
+
+    ''' <summary>The item's open document, else the file opened in the background (not active).</summary>
+    Private Function Load() As Document
+        Dim doc As Document = If(OpenDocument, Ide.DocumentList.FirstOrDefault(Function(d) d.FullName = FileName))
+        If doc Is Nothing Then
+            doc = New Document(FileName, System.IO.File.ReadAllText(FileName))
+            Ide.DocumentList.Add(doc)
+            Ide.WindowList.Add(doc.Window)
+        End If
+        Return doc
+    End Function
+
+    Public Function Open(Optional ByVal ViewKind As String = "{00000000-0000-0000-0000-000000000000}") As EnvDTE.Window Implements EnvDTE.ProjectItem.Open
+        Return Load().Window
+    End Function
+
+    Public ReadOnly Property IsOpen(Optional ByVal ViewKind As String = "{FFFFFFFF-FFFF-FFFF-FFFF-FFFFFFFFFFFF}") As Boolean Implements EnvDTE.ProjectItem.IsOpen
+        Get
+            Return Document IsNot Nothing
+        End Get
+    End Property
+
+    ''' <summary>A folder's items; a file's is an empty collection.</summary>
+    Public ReadOnly Property ProjectItems() As EnvDTE.ProjectItems Implements EnvDTE.ProjectItem.ProjectItems
+        Get
+            If Items Is Nothing Then Items = New ProjectItems(Project, Me)
+            Return Items
+        End Get
+    End Property
+
+    Public ReadOnly Property Collection() As EnvDTE.ProjectItems Implements EnvDTE.ProjectItem.Collection
+        Get
+            Return Owner
+        End Get
+    End Property
+
+    Public ReadOnly Property ContainingProject() As EnvDTE.Project Implements EnvDTE.ProjectItem.ContainingProject
+        Get
+            Return Project
+        End Get
+    End Property
+
+    Public ReadOnly Property FileCount() As Short Implements EnvDTE.ProjectItem.FileCount
+        Get
+            Return 1
         End Get
     End Property
 
@@ -47,10 +97,6 @@ Public Class ProjectItem
     End Property
 
     Public Function SaveAs(ByVal NewFileName As String) As Boolean Implements EnvDTE.ProjectItem.SaveAs
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function Open(Optional ByVal ViewKind As String = "{00000000-0000-0000-0000-000000000000}") As EnvDTE.Window Implements EnvDTE.ProjectItem.Open
         Throw New NotImplementedException()
     End Function
 
@@ -79,18 +125,6 @@ Public Class ProjectItem
         End Set
     End Property
 
-    Public ReadOnly Property FileCount() As Short Implements EnvDTE.ProjectItem.FileCount
-        Get
-            Throw New NotImplementedException()
-        End Get
-    End Property
-
-    Public ReadOnly Property Collection() As EnvDTE.ProjectItems Implements EnvDTE.ProjectItem.Collection
-        Get
-            Throw New NotImplementedException()
-        End Get
-    End Property
-
     Public ReadOnly Property Properties() As EnvDTE.Properties Implements EnvDTE.ProjectItem.Properties
         Get
             Throw New NotImplementedException()
@@ -98,18 +132,6 @@ Public Class ProjectItem
     End Property
 
     Public ReadOnly Property Kind() As String Implements EnvDTE.ProjectItem.Kind
-        Get
-            Throw New NotImplementedException()
-        End Get
-    End Property
-
-    Public ReadOnly Property ProjectItems() As EnvDTE.ProjectItems Implements EnvDTE.ProjectItem.ProjectItems
-        Get
-            Throw New NotImplementedException()
-        End Get
-    End Property
-
-    Public ReadOnly Property IsOpen(Optional ByVal ViewKind As String = "{FFFFFFFF-FFFF-FFFF-FFFF-FFFFFFFFFFFF}") As Boolean Implements EnvDTE.ProjectItem.IsOpen
         Get
             Throw New NotImplementedException()
         End Get
@@ -155,12 +177,6 @@ Public Class ProjectItem
     End Property
 
     Public ReadOnly Property SubProject() As EnvDTE.Project Implements EnvDTE.ProjectItem.SubProject
-        Get
-            Throw New NotImplementedException()
-        End Get
-    End Property
-
-    Public ReadOnly Property ContainingProject() As EnvDTE.Project Implements EnvDTE.ProjectItem.ContainingProject
         Get
             Throw New NotImplementedException()
         End Get
