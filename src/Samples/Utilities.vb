@@ -157,13 +157,13 @@ Public Module Utilities
                 exepath += "PublicAssemblies\"
                 Dim dotnetsdkkey As RegistryKey
                 dotnetsdkkey = Registry.LocalMachine.OpenSubKey("software\microsoft\.NetFramework")
-                Dim dotnetsdkloc As String
+                Dim dotnetsdkloc As String = "bin"
                 If Not dotnetsdkkey Is Nothing Then
                     ' "bin" is appended directly, so the registry value must end with a backslash,
                     ' as in "...\v2.0\" giving "...\v2.0\bin".
                     dotnetsdkloc = dotnetsdkkey.GetValue("SDKInstallRootv2.0", "") & "bin"
                 End If
-                ' An empty registry value leaves only "bin", which means no SDK path was found.
+                ' A missing key or an empty registry value leaves only "bin": no SDK path was found.
                 If dotnetsdkloc = "bin" Then
                     MsgBox("Unable to get tlbimp.exe location from registry")
                     Return
@@ -292,6 +292,7 @@ Public Module Utilities
                 If el.Kind = vsCMElement.vsCMElementFunction Then
                     Dim fn As CodeFunction = CType(el, CodeFunction)
                     editPoint.MoveToPoint(fn.GetStartPoint(vsCMPart.vsCMPartHeader))
+                    editPoint.StartOfLine()
                     Dim p As CodeElements
                     p = fn.Parameters
                     ' The new line pushes the header down, and LineUp moves onto the blank line so

@@ -1,7 +1,8 @@
 Partial Public Class TextSelection
 
+    ''' <summary>Indents the selected lines by their block depth.</summary>
     Public Sub SmartFormat() Implements EnvDTE.TextSelection.SmartFormat
-        Throw New NotImplementedException()
+        CodeSyntax.SmartFormat(Document, Top, Bottom)
     End Sub
 
 End Class
