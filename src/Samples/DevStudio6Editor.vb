@@ -738,21 +738,24 @@ Public Module DevStudio6Editor
 
             ' Place a tab at the beginning of each line
             sel = _ApplicationObjects.DTE.ActiveDocument.Selection
+            ' The new text is built in cons and set once: setting sel.Text collapses the selection.
+            cons = sel.Text
             ' A tab is inserted after each line feed. The first line gets its tab from the
             ' wrapping step below.
-            For tmp1 = 1 To Len(sel.Text) - 1
-                If Mid(sel.Text, tmp1, 1) = vbLf Then _
-                sel.Text = Left(sel.Text, tmp1) & vbTab & Right(sel.Text, Len(sel.Text) - tmp1)
+            For tmp1 = 1 To Len(cons) - 1
+                If Mid(cons, tmp1, 1) = vbLf Then _
+                cons = Left(cons, tmp1) & vbTab & Right(cons, Len(cons) - tmp1)
             Next
 
             ' Wrap the code with the preprocessor codes
             If txt <> "" And valid = True Then
                 ' For the control variable DEBUG and the selection "a" LF "b", this produces LF
                 ' "#ifdef DEBUG" LF, tab "a" LF, tab "b" LF, "#endif //DEBUG".
-                sel.Text = vbLf & defStr & txt & vbLf & vbTab & sel.Text & vbLf & "#endif //" & txt
+                cons = vbLf & defStr & txt & vbLf & vbTab & cons & vbLf & "#endif //" & txt
                 ' Ensures that the "#endif" line ends with a line feed.
-                If Right(sel.Text, 1) <> vbLf Then sel.Text = sel.Text & vbLf
+                If Right(cons, 1) <> vbLf Then cons = cons & vbLf
             End If
+            sel.Text = cons
         End If
     End Sub
 

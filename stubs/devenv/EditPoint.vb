@@ -249,8 +249,9 @@ Public Class EditPoint
         Throw New NotImplementedException()
     End Function
 
+    ''' <summary>Inserts spaces up to the display column; nothing where the point is past it.</summary>
     Public Sub PadToColumn(ByVal Column As Integer) Implements EnvDTE.EditPoint.PadToColumn
-        Throw New NotImplementedException()
+        If DisplayColumn < Column Then Insert(New String(" "c, Column - DisplayColumn))
     End Sub
 
     Public Sub InsertFromFile(ByVal File As String) Implements EnvDTE.EditPoint.InsertFromFile

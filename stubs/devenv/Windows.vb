@@ -255,7 +255,7 @@ Public Class Window
 
     Public ReadOnly Property [Type]() As EnvDTE.vsWindowType Implements EnvDTE.Window.[Type]
         Get
-            Throw New NotImplementedException()
+            Return If(DocumentWindow IsNot Nothing, EnvDTE.vsWindowType.vsWindowTypeDocument, EnvDTE.vsWindowType.vsWindowTypeToolWindow)
         End Get
     End Property
 

@@ -9,4 +9,105 @@ Public Class EditorTests
         Run("Macros.Samples.VSEditor.CommentRegion")
         Assert.Equal("class A" & vbCrLf & "//{" & vbCrLf & "//    int x;" & vbCrLf & "}" & vbCrLf, Text(doc))
     End Sub
+
+    ''' <summary>The lines joined, each ending in CR LF.</summary>
+    Private Shared Function L(ByVal ParamArray lines As String()) As String
+        Return String.Join(vbCrLf, lines) & vbCrLf
+    End Function
+
+    <Fact>
+    Public Sub CommentRegionUsesTheApostropheInBasic()
+        StartIde()
+        Dim doc = Open("a.vb", L("Module M", "    Sub S()", "    End Sub", "End Module"))
+        Run("Edit.GoTo 2")
+        Run("Edit.LineDownExtend")
+        Run("Macros.Samples.VSEditor.CommentRegion")
+        Assert.Equal(L("Module M", "'    Sub S()", "'    End Sub", "End Module"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub NewCommentLineStartsACommentOnANewLine()
+        StartIde()
+        Dim doc = Open("a.cs", L("int x;", "int y;"))
+        Run("Edit.LineEnd")
+        Run("Macros.Samples.VSEditor.NewCommentLine")
+        Assert.Equal(L("int x;", "// ", "int y;"), Text(doc))
+        Assert.Equal(4, doc.TextDocument.TextSelection.CurrentColumn)
+    End Sub
+
+    <Fact>
+    Public Sub TopOfBlockGoesUpPastBlankLinesToTheLessIndentedLine()
+        StartIde()
+        Dim doc = Open("a.cs", L("class A", "{", "    void F()", "    {", "        int x;", "", "        int y;", "    }"))
+        Run("Edit.GoTo 7")
+        Run("Macros.Samples.VSEditor.TopOfBlock")
+        Assert.Equal(4, doc.TextDocument.TextSelection.CurrentLine)
+        Assert.Equal(5, doc.TextDocument.TextSelection.CurrentColumn)
+    End Sub
+
+    <Fact>
+    Public Sub LineEmUpAlignsTheFirstUnalignedColumn()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a = 1;", "long bb = 22;", "char c = 3;", "x"))
+        Run("Edit.GoTo 4")
+        Run("Edit.LineUpExtend")
+        Run("Edit.LineUpExtend")
+        Run("Edit.LineUpExtend")
+        Run("Macros.Samples.VSEditor.LineEmUp")
+        Assert.Equal(L("int a   = 1;", "long bb = 22;", "char c  = 3;", "x"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub FixLineEndsTrimsTheLinesAboveTheBottomLine()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a = 1 ;  ", "int b;" & vbTab & " ", "int c;  "))
+        Run("Edit.GoTo 1")
+        Run("Edit.LineDownExtend")
+        Run("Edit.LineDownExtend")
+        Run("Macros.Samples.VSEditor.FixLineEnds")
+        Assert.Equal(L("int a = 1;", "int b;", "int c;  "), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub FillCommentParagraphRefillsToTheFillColumn()
+        StartIde()
+        Dim doc = Open("a.cs", L("x", "    // one two", "    // three four five six seven eight nine", "    // ten", "y"))
+        Run("Edit.GoTo 3")
+        Run("Macros.Samples.VSEditor.SetFillColumn 30")
+        Run("Macros.Samples.VSEditor.FillCommentParagraph")
+        Assert.Equal(L("x", "    // one two three four", "    // five six seven eight ", "    // nine ten", "y"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub FillCommentParagraphAsksForTheFillColumnFirst()
+        StartIde()
+        Dim doc = Open("a.vb", L("' aaa bbb ccc ddd", "x"))
+        Run("Macros.Samples.VSEditor.FillCommentParagraph", "12")
+        Assert.Equal(L("' aaa bbb ", "' ccc ddd", "x"), Text(doc))
+    End Sub
+
+    <Theory>
+    <InlineData("InsertTime", "T")>
+    <InlineData("InsertDate", "D")>
+    <InlineData("InsertTimeDate", "D T")>
+    Public Sub InsertTimeAndDateInsertTheLongFormsAtTheCaret(ByVal macro As String, ByVal formats As String)
+        StartIde()
+        Dim doc = Open("a.txt", "ab")
+        Run("Edit.CharRight")
+        Dim before As DateTime = DateTime.Now
+        Run("Macros.Samples.VSEditor." & macro)
+        Dim shown As Func(Of DateTime, String) = Function(t) "a" & String.Join(" ", formats.Split(" "c).Select(Function(f) t.ToString(f))) & "b"
+        Assert.Contains(Text(doc), {shown(before), shown(DateTime.Now)})
+    End Sub
+
+    <Fact>
+    Public Sub LineToTopAndCenterScreenScrollThePane()
+        StartIde()
+        Dim doc = Open("a.txt", String.Concat(Enumerable.Range(1, 60).Select(Function(i) "line " & i & vbCrLf)))
+        Run("Edit.GoTo 30")
+        Run("Macros.Samples.VSEditor.LineToTop")
+        Assert.Equal(30, doc.TextDocument.TopLine)
+        Run("Macros.Samples.VSEditor.CenterScreen")
+        Assert.Equal(10, doc.TextDocument.TopLine)
+    End Sub
 End Class

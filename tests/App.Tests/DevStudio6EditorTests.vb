@@ -1,0 +1,133 @@
+' Samples.DevStudio6Editor's editing macros, run through the IDE stand-in.
+Public Class DevStudio6EditorTests
+    Private Const Macro As String = "Macros.Samples.DevStudio6Editor."
+
+    ''' <summary>The lines joined, each ending in CR LF.</summary>
+    Private Shared Function L(ByVal ParamArray lines As String()) As String
+        Return String.Join(vbCrLf, lines) & vbCrLf
+    End Function
+
+    ''' <summary>Runs the macro and returns what devenv printed, its dialogs among it.</summary>
+    Private Shared Function Shown(ByVal name As String, ByVal ParamArray answers As String()) As String
+        Dim out As New StringWriter(), was As TextWriter = Console.Out
+        Console.SetOut(out)
+        Try
+            Run(Macro & name, answers)
+        Finally
+            Console.SetOut(was)
+        End Try
+        Return out.ToString()
+    End Function
+
+    <Fact>
+    Public Sub CommentOutWrapsACppSelectionInABlockComment()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a;", "int b;"))
+        Run("Edit.GoTo 2")
+        Run("Edit.LineEndExtend")
+        Run(Macro & "CommentOut")
+        Assert.Equal(L("int a;", "/*int b;*/"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub CommentOutMarksEachLineOfADefSelection()
+        StartIde()
+        Dim doc = Open("a.def", L("LIBRARY foo", "EXPORTS", "  Fn1", "  Fn2"))
+        Run("Edit.GoTo 2")
+        Run("Edit.LineDownExtend")
+        Run(Macro & "CommentOut")
+        Assert.Equal(L("LIBRARY foo", " ; EXPORTS", " ;   Fn1", "  Fn2"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub CommentOutSaysATextFileIsNotRecognized()
+        StartIde()
+        Dim doc = Open("a.txt", L("hello"))
+        Run("Edit.LineEndExtend")
+        Assert.Contains("because the file type was unrecognized", Shown("CommentOut", "OK"))
+        Assert.Equal(L("hello"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub ToggleCommentStyleSwapsLineAndBlockComments()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a; // first", "/* second */"))
+        Run("Edit.WordRight")
+        Run("Edit.WordRight")
+        Run("Edit.WordRight")
+        Run("Edit.LineEndExtend")
+        Run(Macro & "ToggleCommentStyle")
+        Run("Edit.GoTo 2")
+        Run("Edit.LineEndExtend")
+        Run(Macro & "ToggleCommentStyle")
+        Assert.Equal(L("int a; /* first*/", "//second "), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub AddRevisionMarksGoesBelowTheLeadingLineComments()
+        StartIde()
+        Dim doc = Open("a.cpp", L("// a.cpp", "// header", "int a;"))
+        Run(Macro & "AddRevisionMarks")
+        Dim entry As String = vbLf & "/*" & New String("*"c, 35) & vbLf & "  REVISION LOG ENTRY" & vbLf & "  Revision By: ..." & vbLf & "  Revised on (now)" & vbLf & "  Comments: ..." & vbLf & " " & New String("*"c, 35) & "*/" & vbLf
+        Assert.Equal(L("// a.cpp", "// header") & entry & L("int a;"), System.Text.RegularExpressions.Regex.Replace(Text(doc), "Revised on [^\n]+", "Revised on (now)"))
+    End Sub
+
+    <Fact>
+    Public Sub AddFunctionDescriptionListsBothParameters()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int x;", "int Foo(int a, char b);"))
+        Run("Edit.GoTo 2")
+        Run("Edit.LineEndExtend")
+        Run(Macro & "AddFunctionDescription")
+        Assert.Equal("int x;" & vbCrLf & vbLf & "// Function name   : Foo" & vbLf & "// Description     : " & vbLf & "// Return type     : int " & vbLf &
+            "// Argument        : int a" & vbLf & "// Argument        : char b" & vbLf & vbLf & L("int Foo(int a, char b);"), Text(doc))
+    End Sub
+
+    <Theory>
+    <InlineData("ifdefOut", "#ifdef ")>
+    <InlineData("ifndefOut", "#ifndef ")>
+    Public Sub PoundDefOutWrapsAndIndentsTheSelectedLines(ByVal name As String, ByVal directive As String)
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a;", "int b;", "int y;"))
+        Run("Edit.LineDownExtend")
+        Run("Edit.LineEndExtend")
+        Run(Macro & name, "DEBUG")
+        Assert.Equal(vbLf & directive & "DEBUG" & vbLf & vbTab & "int a;" & vbCrLf & vbTab & "int b;" & vbLf & "#endif //DEBUG" & vbLf & vbCrLf & L("int y;"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub IfdefOutRefusesAnInvalidIdentifier()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a;"))
+        Run("Edit.LineEndExtend")
+        Assert.Contains("""9bad"" is not a valid C identifier.", Shown("ifdefOut", "9bad", "OK"))
+        Assert.Equal(L("int a;"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub OneTimeIncludeGuardsAHeader()
+        StartIde()
+        Dim doc = Open("foo.h", L("int f();"))
+        Run(Macro & "OneTimeInclude", "OK")
+        Assert.Equal("#ifndef __FOO_H__" & vbLf & "#define __FOO_H__" & vbLf & L("int f();") & vbLf & "#endif //__FOO_H__", Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub OneTimeIncludeRefusesACppFile()
+        StartIde()
+        Dim doc = Open("a.cpp", L("int a;"))
+        Assert.Contains("This macro can only be run on .h or .hpp files", Shown("OneTimeInclude", "OK"))
+        Assert.Equal(L("int a;"), Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub MultiplePastesPastesTheCopiedTextOnLinesOfItsOwn()
+        StartIde()
+        Dim doc = Open("a.txt", L("abc", "x"))
+        Run("Edit.LineEndExtend")
+        Run("Edit.Copy")
+        Run("Edit.GoTo 2")
+        Run(Macro & "MultiplePastes", "3")
+        Assert.Equal(L("abc", "abc" & vbLf & "abc" & vbLf & "abc" & vbLf & "x"), Text(doc))
+    End Sub
+End Class
