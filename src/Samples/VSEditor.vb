@@ -961,7 +961,7 @@ Public Module VSEditor
         ' passedString.
         Do While (l2 <> sel.ActivePoint.Line Or bDone = False)
             sel.SelectLine()
-            If DTE.Find.Execute() = vsFindResult.vsFindResultNotFound Then
+            If DTE.Find.Execute() = vsFindResult.vsFindResultNotFound AndAlso sel.Text.Trim() <> "" Then
                 ' The selected text includes its line break, so each entry ends a line in the
                 ' pane.
                 winPane.OutputString(sel.Text)

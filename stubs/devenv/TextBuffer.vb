@@ -15,7 +15,8 @@ Public Class TextBuffer
     End Sub
 
     ''' <summary>Replaces length characters at offset with newText. Points after the change move
-    ''' with it, points inside it go to its end, and mover goes to the end of the new text.</summary>
+    ''' with it, points inside it go to its end (or stay, where the new text is as long as the
+    ''' old), and mover goes to the end of the new text.</summary>
     Public Sub Replace(ByVal offset As Integer, ByVal length As Integer, ByVal newText As String, Optional ByVal mover As EditPoint = Nothing)
         If length = 0 AndAlso newText.Length = 0 Then Return
         Text = Text.Remove(offset, length).Insert(offset, newText)
@@ -30,7 +31,7 @@ Public Class TextBuffer
                 p.Offset = offset + newText.Length
             ElseIf p.Offset >= offset + length AndAlso p.Offset > offset Then
                 p.Offset += newText.Length - length
-            ElseIf p.Offset > offset Then
+            ElseIf p.Offset > offset AndAlso newText.Length <> length Then
                 p.Offset = offset + newText.Length
             End If
         Next

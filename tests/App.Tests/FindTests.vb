@@ -1,0 +1,138 @@
+' Samples' find, clipboard, print and document macros, run through the IDE stand-in.
+Public Class FindTests
+    Private Const Fruit As String = "apple pie" & vbCrLf & "banana split" & vbCrLf & vbCrLf & "cherry tart" & vbCrLf & "Apple cake" & vbCrLf
+    Private ReadOnly nl As String = Environment.NewLine
+
+    Private Function Pane(ByVal name As String) As String
+        Return Devenv.Ide.OutputWindow.Panes.List.First(Function(p) p.Name = name).Text.ToString()
+    End Function
+
+    ''' <summary>A fresh IDE with the fruit file open, then each command run on it.</summary>
+    Private Function OpenFruit(ByVal ParamArray commands As String()) As Devenv.Document
+        StartIde()
+        Dim doc As Devenv.Document = Open("a.txt", Fruit)
+        For Each command As String In commands
+            Run(command)
+        Next
+        Return doc
+    End Function
+
+    <Fact>
+    Public Sub ListMatchingLinesListsEachMatchingLineOnce()
+        OpenFruit()
+        Run("Macros.Samples.VSEditor.ListMatchingLines", "apple")
+        Assert.Equal("line 1: apple pie" & vbCrLf & "line 5: Apple cake" & vbCrLf, Pane("Matching Lines"))
+    End Sub
+
+    <Fact>
+    Public Sub ListNonMatchingLinesListsTheOtherNonBlankLines()
+        OpenFruit()
+        Run("Macros.Samples.VSEditor.ListNonMatchingLines", "apple")
+        Assert.Equal("banana split" & vbCrLf & "cherry tart" & vbCrLf, Pane("Non-matching Lines"))
+    End Sub
+
+    <Fact>
+    Public Sub CountOccurrencesShowsTheCount()
+        OpenFruit()
+        Dim out As New StringWriter(), stdout As TextWriter = Console.Out
+        Console.SetOut(out)
+        Run("Macros.Samples.VSEditor.CountOccurrences", "a", "OK")
+        Console.SetOut(stdout)
+        Assert.Contains("There were 7 occurrences.", out.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub DoForWholeFileRunsTheCommandOnAllAndRestoresTheSelection()
+        Dim doc As Devenv.Document = OpenFruit("Edit.GoTo 2", "Edit.WordRightExtend")
+        Run("Macros.Samples.VSEditor.DoForWholeFile", "")
+        Assert.Equal(Fruit, Text(doc))
+        Run("Macros.Samples.VSEditor.DoForWholeFile", "Edit.MakeUppercase")
+        Assert.Equal(Fruit.ToUpper(), Text(doc))
+        Assert.Equal("BANANA ", doc.TextDocument.TextSelection.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SaveBackupWritesTheBufferBesideTheUntouchedFile()
+        Dim doc As Devenv.Document = OpenFruit("Edit.SelectAll", "Edit.MakeUppercase")
+        Run("Macros.Samples.VSEditor.SaveBackup")
+        Assert.Equal(Fruit.ToUpper(), File.ReadAllText(Path.Combine(Folder, "a.txt.bak")))
+        Assert.Equal(Fruit, File.ReadAllText(Path.Combine(Folder, "a.txt")))
+        Assert.Same(doc, Assert.Single(Devenv.Ide.DocumentList))
+    End Sub
+
+    <Fact>
+    Public Sub PrintNumberedLinesPrintsANumberedCopy()
+        StartIde()
+        Dim doc As Devenv.Document = Open("a.txt", "x" & vbCrLf & "y")
+        Run("Macros.Samples.VSEditor.PrintNumberedLines")
+        Assert.Equal("--- TextFile1.txt ---" & nl & "1. x" & vbCrLf & "2. y" & nl, Devenv.Ide.Printed.ToString())
+        Assert.Equal("x" & vbCrLf & "y", Text(doc))
+        Assert.Same(doc, Assert.Single(Devenv.Ide.DocumentList))
+    End Sub
+
+    <Fact>
+    Public Sub FindCaseOpensFindForTheWordWithMatchCase()
+        OpenFruit("Edit.GoTo 2")
+        Run("Macros.Samples.Utilities.FindCase")
+        Assert.Equal("banana", Devenv.Ide.Find.FindWhat)
+        Assert.True(Devenv.Ide.Find.MatchCase)
+    End Sub
+
+    <Fact>
+    Public Sub FindLastTargetKeepsTheLastSearch()
+        OpenFruit("Edit.Find cherry", "Edit.GoTo 2")
+        Run("Macros.Samples.Utilities.FindLastTarget")
+        Assert.Equal("cherry", Devenv.Ide.Find.FindWhat)
+    End Sub
+
+    <Fact>
+    Public Sub FindLineFindsTheSelectionLessItsLastCharacter()
+        OpenFruit("Edit.GoTo 2", "Edit.WordRightExtend")
+        Run("Macros.Samples.Utilities.FindLine")
+        Assert.Equal("banana", Devenv.Ide.Find.FindWhat)
+    End Sub
+
+    <Fact>
+    Public Sub ListModifiedDocumentsGoesToThePaneOrTheActiveCommandWindow()
+        OpenFruit()
+        Open("b.txt", "b")
+        Run("Edit.SelectAll")
+        Run("Edit.MakeUppercase")
+        Run("Macros.Samples.Utilities.ListModifiedDocuments")
+        Dim line As String = "b.txt   " & Path.Combine(Folder, "b.txt") & vbCrLf
+        Assert.Equal(line, Pane("Modified Documents"))
+        Run("View.CommandWindow")
+        Run("Macros.Samples.Utilities.ListModifiedDocuments")
+        Assert.Equal(line, Devenv.Ide.CommandWindow.Text.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub AutoCompleteFromFileCompletesFromAWordFurtherOn()
+        StartIde()
+        Dim doc As Devenv.Document = Open("a.cpp", "{" & vbCrLf & "fo" & vbCrLf & "    int foobar = 1;" & vbCrLf & "}")
+        Run("Edit.GoTo 2")
+        Run("Edit.LineEnd")
+        Run("Macros.Samples.DevStudio6Editor.AutoCompleteFromFile")
+        Assert.Equal("{" & vbCrLf & "foobar" & vbCrLf & "    int foobar = 1;" & vbCrLf & "}", Text(doc))
+    End Sub
+
+    <Fact>
+    Public Sub PrintAllOpenDocumentsPrintsEach()
+        StartIde()
+        Open("a.txt", "alpha")
+        Open("b.txt", "beta" & vbCrLf)
+        Run("Macros.Samples.DevStudio6Editor.PrintAllOpenDocuments")
+        Assert.Equal("--- a.txt ---" & nl & "alpha" & nl & "--- b.txt ---" & nl & "beta" & vbCrLf, Devenv.Ide.Printed.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub CloseExceptActiveLeavesTheActiveDocument()
+        StartIde()
+        Open("a.txt", "a")
+        Dim b As Devenv.Document = Open("b.txt", "b")
+        Open("c.txt", "c")
+        b.Activate()
+        Run("Macros.Samples.DevStudio6Editor.CloseExceptActive")
+        Assert.Same(b, Assert.Single(Devenv.Ide.DocumentList))
+    End Sub
+End Class
