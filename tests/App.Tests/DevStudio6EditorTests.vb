@@ -7,18 +7,6 @@ Public Class DevStudio6EditorTests
         Return String.Join(vbCrLf, lines) & vbCrLf
     End Function
 
-    ''' <summary>Runs the macro and returns what devenv printed, its dialogs among it.</summary>
-    Private Shared Function Shown(ByVal name As String, ByVal ParamArray answers As String()) As String
-        Dim out As New StringWriter(), was As TextWriter = Console.Out
-        Console.SetOut(out)
-        Try
-            Run(Macro & name, answers)
-        Finally
-            Console.SetOut(was)
-        End Try
-        Return out.ToString()
-    End Function
-
     <Fact>
     Public Sub CommentOutWrapsACppSelectionInABlockComment()
         StartIde()
@@ -44,7 +32,7 @@ Public Class DevStudio6EditorTests
         StartIde()
         Dim doc = Open("a.txt", L("hello"))
         Run("Edit.LineEndExtend")
-        Assert.Contains("because the file type was unrecognized", Shown("CommentOut", "OK"))
+        Assert.Contains("because the file type was unrecognized", Shown(Macro & "CommentOut", "OK"))
         Assert.Equal(L("hello"), Text(doc))
     End Sub
 
@@ -100,7 +88,7 @@ Public Class DevStudio6EditorTests
         StartIde()
         Dim doc = Open("a.cpp", L("int a;"))
         Run("Edit.LineEndExtend")
-        Assert.Contains("""9bad"" is not a valid C identifier.", Shown("ifdefOut", "9bad", "OK"))
+        Assert.Contains("""9bad"" is not a valid C identifier.", Shown(Macro & "ifdefOut", "9bad", "OK"))
         Assert.Equal(L("int a;"), Text(doc))
     End Sub
 
@@ -116,7 +104,7 @@ Public Class DevStudio6EditorTests
     Public Sub OneTimeIncludeRefusesACppFile()
         StartIde()
         Dim doc = Open("a.cpp", L("int a;"))
-        Assert.Contains("This macro can only be run on .h or .hpp files", Shown("OneTimeInclude", "OK"))
+        Assert.Contains("This macro can only be run on .h or .hpp files", Shown(Macro & "OneTimeInclude", "OK"))
         Assert.Equal(L("int a;"), Text(doc))
     End Sub
 

@@ -3,10 +3,6 @@ Public Class FindTests
     Private Const Fruit As String = "apple pie" & vbCrLf & "banana split" & vbCrLf & vbCrLf & "cherry tart" & vbCrLf & "Apple cake" & vbCrLf
     Private ReadOnly nl As String = Environment.NewLine
 
-    Private Function Pane(ByVal name As String) As String
-        Return Devenv.Ide.OutputWindow.Panes.List.First(Function(p) p.Name = name).Text.ToString()
-    End Function
-
     ''' <summary>A fresh IDE with the fruit file open, then each command run on it.</summary>
     Private Function OpenFruit(ByVal ParamArray commands As String()) As Devenv.Document
         StartIde()
@@ -34,11 +30,7 @@ Public Class FindTests
     <Fact>
     Public Sub CountOccurrencesShowsTheCount()
         OpenFruit()
-        Dim out As New StringWriter(), stdout As TextWriter = Console.Out
-        Console.SetOut(out)
-        Run("Macros.Samples.VSEditor.CountOccurrences", "a", "OK")
-        Console.SetOut(stdout)
-        Assert.Contains("There were 7 occurrences.", out.ToString())
+        Assert.Contains("There were 7 occurrences.", Shown("Macros.Samples.VSEditor.CountOccurrences", "a", "OK"))
     End Sub
 
     <Fact>

@@ -29,6 +29,23 @@ Public Module MacroHost
         End If
     End Sub
 
+    ''' <summary>Runs the command as Run does and returns what devenv printed, its dialogs among it.</summary>
+    Public Function Shown(ByVal command As String, ByVal ParamArray answers As String()) As String
+        Dim out As New StringWriter(), was As TextWriter = Console.Out
+        Console.SetOut(out)
+        Try
+            Run(command, answers)
+        Finally
+            Console.SetOut(was)
+        End Try
+        Return out.ToString()
+    End Function
+
+    ''' <summary>The text of the Output pane called name.</summary>
+    Public Function Pane(ByVal name As String) As String
+        Return Devenv.Ide.OutputWindow.Panes.List.First(Function(p) p.Name = name).Text.ToString()
+    End Function
+
     Public Function Text(ByVal doc As Devenv.Document) As String
         Return doc.TextDocument.Buffer.Text
     End Function

@@ -71,12 +71,8 @@ Public Class OptionsTests
         Devenv.Ide.WindowList(1).AutoHides = True
         Run("Macros.Samples.Utilities.SaveView", "wide")
         StartIde()
-        Dim out As New StringWriter(), stdout As TextWriter = Console.Out
-        Console.SetOut(out)
-        Run("Macros.Samples.Utilities.LoadView", "", "OK")
+        Assert.Contains("Empty string, enter a window layout name", Shown("Macros.Samples.Utilities.LoadView", "", "OK"))
         Run("Macros.Samples.Utilities.LoadView", "wide")
-        Console.SetOut(stdout)
-        Assert.Contains("Empty string, enter a window layout name", out.ToString())
         Assert.True(Devenv.Ide.WindowList(1).AutoHides)
         Assert.False(Devenv.Ide.WindowList(0).AutoHides)
     End Sub

@@ -8,22 +8,6 @@ Public Class ReleaseTests
         Return file
     End Function
 
-    ''' <summary>Runs the command, answering its dialogs, and returns what it printed.</summary>
-    Private Shared Function Printed(ByVal command As String, ByVal ParamArray answers As String()) As String
-        Dim out As New StringWriter(), stdout As TextWriter = Console.Out
-        Console.SetOut(out)
-        Try
-            Run(command, answers)
-        Finally
-            Console.SetOut(stdout)
-        End Try
-        Return out.ToString()
-    End Function
-
-    Private Shared Function Pane(ByVal name As String) As String
-        Return Devenv.Ide.OutputWindow.Panes.List.Single(Function(p) p.Name = name).Text.ToString()
-    End Function
-
     Private Shared Sub StartOnDrives()
         StartIde()
         Environment.SetEnvironmentVariable("WINDRIVES", Folder)
@@ -41,11 +25,11 @@ Public Class ReleaseTests
         Run("Macros.Valve.Perforce.RevertCurrentFile")
         Assert.Equal("head", IO.File.ReadAllText(a))
         Devenv.Ide.OpenFile(b)
-        Assert.Contains(b & " - file(s) not on client.", Printed("Macros.Valve.Perforce.EditCurrentFile", "OK"))
+        Assert.Contains(b & " - file(s) not on client.", Shown("Macros.Valve.Perforce.EditCurrentFile", "OK"))
         Run("Macros.Valve.Perforce.AddCurrentFile")
         Assert.Equal(String.Format("{0} edited successfully.{2}{0} reverted successfully.{2}{1} added successfully.{2}", a, b, vbLf), Pane("Perforce"))
         Devenv.Ide.OpenFile(Put("other/c.cpp", ""))
-        Assert.Contains("Can't find p4config file above", Printed("Macros.Valve.Perforce.EditCurrentFile", "OK"))
+        Assert.Contains("Can't find p4config file above", Shown("Macros.Valve.Perforce.EditCurrentFile", "OK"))
     End Sub
 
     <Fact>
@@ -105,7 +89,7 @@ Public Class ReleaseTests
         Dim server As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & exe & """") With {.WorkingDirectory = Folder, .UseShellExecute = False, .RedirectStandardOutput = True})
         Try
             server.StandardOutput.ReadLine() ' it listens
-            Assert.Contains("[dialog] App: Succeeded!", Printed("Macros.QuickRouteMacros.UploadDevelopmentVersion.C_Upload", "OK"))
+            Assert.Contains("[dialog] App: Succeeded!", Shown("Macros.QuickRouteMacros.UploadDevelopmentVersion.C_Upload", "OK"))
             Assert.Equal(IO.File.ReadAllText(msi), IO.File.ReadAllText(Path.Combine(Folder, "routedownloads/quickroute/download/QuickRoute_2.3.0.0_Setup.msi")))
             Assert.Contains("Development version: 2.3.0", New Net.WebClient().DownloadString("http://www.routedownloads.example/quickroute/download/"))
         Finally

@@ -15,22 +15,6 @@ Public Class SolutionTests
         Return Path.Combine(dir, name & ".vbproj")
     End Function
 
-    ''' <summary>Runs the macro and returns what devenv printed, its dialogs among it.</summary>
-    Private Shared Function Shown(ByVal macro As String, ByVal ParamArray answers As String()) As String
-        Dim out As New StringWriter(), was As TextWriter = Console.Out
-        Console.SetOut(out)
-        Try
-            Run(macro, answers)
-        Finally
-            Console.SetOut(was)
-        End Try
-        Return out.ToString()
-    End Function
-
-    Private Shared Function Pane(ByVal name As String) As String
-        Return Devenv.Ide.OutputWindow.Panes.List.First(Function(p) p.Name = name).Text.ToString()
-    End Function
-
     <Fact>
     Public Sub ListProjListsTheFilesIndentedByFolder()
         StartIde()
