@@ -106,8 +106,9 @@ Public Module Ide
         Macros.ShutdownAll()
     End Sub
 
-    ''' <summary>The IDE's macro error for an exception a macro threw.</summary>
+    ''' <summary>The IDE's message for a failed command: a macro's exception is its macro error.</summary>
     Public Function Describe(ByVal ex As Exception) As String
+        If Not TypeOf ex Is Reflection.TargetInvocationException Then Return ex.Message
         While TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing
             ex = ex.InnerException
         End While
