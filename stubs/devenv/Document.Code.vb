@@ -1,3 +1,4 @@
+' The IDE stand-in's Document: its project item.
 Partial Public Class Document
     Private item As ProjectItem
 

@@ -1,3 +1,4 @@
+' The IDE stand-in's EditPoint: its code model members (CodeElement, SmartFormat).
 Partial Public Class EditPoint
 
     ''' <summary>Indents the lines from here to the point by their block depth.</summary>

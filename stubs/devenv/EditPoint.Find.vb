@@ -1,3 +1,4 @@
+' The IDE stand-in's EditPoint: its find and clipboard members, which no macro calls.
 Partial Public Class EditPoint
 
     Public Sub Copy(ByVal PointOrCount As Object, Optional ByVal Append As Boolean = False) Implements EnvDTE.EditPoint.Copy

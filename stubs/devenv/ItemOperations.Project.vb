@@ -1,3 +1,4 @@
+' The IDE stand-in's ItemOperations: new items added to the selected project.
 Partial Public Class ItemOperations
 
     ''' <summary>Writes a file made from the template ("...\Module", else empty) into the

@@ -1,3 +1,4 @@
+' The IDE stand-in's options pages: which page DTE.Properties(category, page) gives.
 Partial Public Class Properties
     Private Shared ReadOnly languages As String() = {"Basic", "PlainText", "CSharp", "HTML", "C/C++", "Visual JSharp", "XML"}
 

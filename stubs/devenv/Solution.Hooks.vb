@@ -1,3 +1,4 @@
+' The IDE stand-in's solution: the macros IDE's macro projects, loaded project files, the selection.
 Partial Public Class Solution
     ''' <summary>The projects, in the order loaded.</summary>
     Public ReadOnly List As New List(Of Project)

@@ -1,3 +1,4 @@
+' The IDE stand-in's TextSelection: SmartFormat.
 Partial Public Class TextSelection
 
     ''' <summary>Indents the selected lines by their block depth.</summary>

@@ -1,3 +1,4 @@
+' The IDE stand-in's tool window hierarchies: Macro Explorer's.
 Imports System.Reflection
 
 Partial Public Class UIHierarchy
