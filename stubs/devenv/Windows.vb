@@ -72,9 +72,10 @@ Public Class Window
         Me.content = content
     End Sub
 
-    ''' <summary>Records a window setting changed in the run.</summary>
-    Private Sub Changed(ByVal setting As String, ByVal value As Object)
-        Ide.Setting("Window " & Caption & " " & setting, value)
+    ''' <summary>Sets a window setting, recording it when it changes in the run.</summary>
+    Private Sub Change(ByRef field As Boolean, ByVal value As Boolean, ByVal setting As String)
+        If value <> field Then Ide.Setting("Window " & Caption & " " & setting, value)
+        field = value
     End Sub
 
     Public Sub Activate() Implements EnvDTE.Window.Activate
@@ -96,8 +97,7 @@ Public Class Window
             Return shown
         End Get
         Set(ByVal value As Boolean)
-            If value <> shown Then Changed("Visible", value)
-            shown = value
+            Change(shown, value, "Visible")
         End Set
     End Property
 
@@ -107,8 +107,7 @@ Public Class Window
         End Get
         Set(ByVal value As Boolean)
             If DocumentWindow IsNot Nothing Then Throw New InvalidOperationException("A document window cannot auto-hide.")
-            If value <> hides Then Changed("AutoHides", value)
-            hides = value
+            Change(hides, value, "AutoHides")
         End Set
     End Property
 
@@ -118,8 +117,7 @@ Public Class Window
         End Get
         Set(ByVal value As Boolean)
             If DocumentWindow IsNot Nothing Then Throw New InvalidOperationException("A document window cannot be linked.")
-            If value <> links Then Changed("Linkable", value)
-            links = value
+            Change(links, value, "Linkable")
         End Set
     End Property
 
@@ -128,8 +126,7 @@ Public Class Window
             Return floating
         End Get
         Set(ByVal value As Boolean)
-            If value <> floating Then Changed("IsFloating", value)
-            floating = value
+            Change(floating, value, "IsFloating")
         End Set
     End Property
 
