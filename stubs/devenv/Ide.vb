@@ -27,9 +27,13 @@ Public Module Ide
     Private activeWin As Window
     Private dialogTimer As Timer
 
-    ''' <summary>Makes the IDE afresh: main form, DTE, tool windows and options.</summary>
+    ''' <summary>Makes the IDE afresh (the macro projects an earlier one started are shut down): main
+    ''' form, DTE, tool windows and options.</summary>
     Public Sub Start()
-        If MainForm IsNot Nothing Then MainForm.Dispose()
+        If MainForm IsNot Nothing Then
+            Shutdown()
+            MainForm.Dispose()
+        End If
         MainForm = New Form() With {.Text = "Microsoft Visual Studio"}
         MainForm.CreateControl()
         MainWindow = New Window("Microsoft Visual Studio", "{00000000-0000-0000-0000-000000000000}", Nothing)
@@ -57,7 +61,6 @@ Public Module Ide
         MacrosIde = New DTE(Solution.MacroProjects())
         Find = New Find2()
         WindowConfigurations = New WindowConfigurations()
-        Macros.Reset()
         dialogTimer = New Timer() With {.Interval = 100}
         AddHandler dialogTimer.Tick, AddressOf AnswerDialogs
         dialogTimer.Start()

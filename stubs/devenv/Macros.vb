@@ -27,10 +27,6 @@ Public Module Macros
         Return Assemblies().Select(Function(a) a.GetType(fullName, False, True)).FirstOrDefault(Function(t) t IsNot Nothing)
     End Function
 
-    Public Sub Reset()
-        started.Clear()
-    End Sub
-
     ''' <summary>Creates the project's _Startup and calls, each where it has it, SetSite, SetTitle,
     ''' SetHandle, PushVBHostIntoLibrary and Startup.</summary>
     Private Sub StartProject(ByVal project As String)
