@@ -8,12 +8,7 @@ Public Class Documents
 
     ''' <summary>A document by 1-based index, by name or by full name.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.Document Implements EnvDTE.Documents.[Item]
-        If TypeOf index Is String Then
-            Dim found As Document = Ide.DocumentList.FirstOrDefault(Function(d) String.Equals(d.Name, CStr(index), StringComparison.OrdinalIgnoreCase) OrElse String.Equals(d.FullName, CStr(index), StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return Ide.DocumentList(CInt(index) - 1)
+        Return Ide.ItemOf(Ide.DocumentList, index, Function(d, name) String.Equals(d.Name, name, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(d.FullName, name, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function Open(ByVal PathName As String, Optional ByVal Kind As String = "Auto", Optional ByVal [ReadOnly] As Boolean = False) As EnvDTE.Document Implements EnvDTE.Documents.Open

@@ -76,6 +76,14 @@ Public Module Ide
         End Set
     End Property
 
+    ''' <summary>A collection's item by 1-based index or, given a string, the first that matches it.</summary>
+    Public Function ItemOf(Of T As Class)(ByVal list As IList(Of T), ByVal index As Object, ByVal matches As Func(Of T, String, Boolean)) As T
+        If Not TypeOf index Is String Then Return list(CInt(index) - 1)
+        Dim found As T = list.FirstOrDefault(Function(x) matches(x, CStr(index)))
+        If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
+        Return found
+    End Function
+
     ''' <summary>Opens a file as a text document, the active one, caret at line 1, column 1.</summary>
     Public Function OpenFile(ByVal path As String) As Document
         Dim full As String = System.IO.Path.GetFullPath(path)

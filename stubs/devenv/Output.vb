@@ -49,12 +49,7 @@ Public Class OutputWindowPanes
 
     ''' <summary>A pane by 1-based index or by name.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.OutputWindowPane Implements EnvDTE.OutputWindowPanes.[Item]
-        If TypeOf index Is String Then
-            Dim found As OutputWindowPane = List.FirstOrDefault(Function(p) p.Name = CStr(index))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return List(CInt(index) - 1)
+        Return Ide.ItemOf(List, index, Function(p, name) p.Name = name)
     End Function
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements EnvDTE.OutputWindowPanes.GetEnumerator, System.Collections.IEnumerable.GetEnumerator

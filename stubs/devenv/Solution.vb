@@ -5,12 +5,7 @@ Partial Public Class Solution
 
     ''' <summary>A project by 1-based index or by name.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.Project Implements EnvDTE._Solution.[Item]
-        If TypeOf index Is String Then
-            Dim found As Project = List.FirstOrDefault(Function(p) String.Equals(p.Name, CStr(index), StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return List(CInt(index) - 1)
+        Return Ide.ItemOf(List, index, Function(p, name) String.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements EnvDTE._Solution.GetEnumerator, System.Collections.IEnumerable.GetEnumerator
@@ -405,12 +400,7 @@ Public Class ProjectItems
 
     ''' <summary>An item by 1-based index or by name.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.ProjectItem Implements EnvDTE.ProjectItems.[Item]
-        If TypeOf index Is String Then
-            Dim found As ProjectItem = List.FirstOrDefault(Function(i) String.Equals(i.Name, CStr(index), StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return List(CInt(index) - 1)
+        Return Ide.ItemOf(List, index, Function(i, name) String.Equals(i.Name, name, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements EnvDTE.ProjectItems.GetEnumerator, System.Collections.IEnumerable.GetEnumerator

@@ -69,12 +69,7 @@ Public Class UIHierarchyItems
 
     ''' <summary>An item by 1-based index or by name.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.UIHierarchyItem Implements EnvDTE.UIHierarchyItems.[Item]
-        If TypeOf index Is String Then
-            Dim found As UIHierarchyItem = List.FirstOrDefault(Function(i) String.Equals(i.Name, CStr(index), StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return List(CInt(index) - 1)
+        Return Ide.ItemOf(List, index, Function(i, name) String.Equals(i.Name, name, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements EnvDTE.UIHierarchyItems.GetEnumerator, System.Collections.IEnumerable.GetEnumerator

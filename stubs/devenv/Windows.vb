@@ -10,12 +10,7 @@ Public Class Windows
 
     ''' <summary>A window by 1-based index, by its kind's GUID or by caption.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.Window Implements EnvDTE.Windows.[Item]
-        If TypeOf index Is String Then
-            Dim found As Window = list.FirstOrDefault(Function(w) String.Equals(w.ObjectKind, CStr(index), StringComparison.OrdinalIgnoreCase) OrElse w.Caption = CStr(index))
-            If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
-            Return found
-        End If
-        Return list(CInt(index) - 1)
+        Return Ide.ItemOf(list, index, Function(w, name) String.Equals(w.ObjectKind, name, StringComparison.OrdinalIgnoreCase) OrElse w.Caption = name)
     End Function
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements EnvDTE.Windows.GetEnumerator, System.Collections.IEnumerable.GetEnumerator
