@@ -742,7 +742,7 @@ Public Module DevStudio6Editor
             cons = sel.Text
             ' A tab is inserted after each line feed. The first line gets its tab from the
             ' wrapping step below.
-            For tmp1 = 1 To Len(cons) - 1
+            For tmp1 = Len(cons) - 1 To 1 Step -1
                 If Mid(cons, tmp1, 1) = vbLf Then _
                 cons = Left(cons, tmp1) & vbTab & Right(cons, Len(cons) - tmp1)
             Next
@@ -908,7 +908,8 @@ Public Module DevStudio6Editor
 
         ' Match the word only where it is not preceded by a letter or number,
         ' so partial words do not appear in the list.
-        regularExp = "[^a-zA-Z0-9]" & word
+        ' The rest of the word is part of the match, so a hit that is the word itself is skipped.
+        regularExp = "[^a-zA-Z0-9]" & word & "[a-zA-Z0-9_]+"
 
         ' ex. This loop will stop after returning to the line you started on
         selectAll = True
@@ -926,11 +927,9 @@ Public Module DevStudio6Editor
                 Exit Do
             End If
 
-            ' Add the found word to the completion words
-            sel.WordRight(False)
-            sel.WordLeft(True)
+            ' Add the found word, without the character before it, to the completion words
             ' Cancel collapses the selection, so the next FindText starts after this hit.
-            AddToCompletionWords(Trim(sel.Text))
+            AddToCompletionWords(Mid(sel.Text, 2))
 
             ' Readjust the search window so we don't match the same thing
             sel.Cancel()
@@ -971,6 +970,11 @@ Public Module DevStudio6Editor
 
         ' Grab the current selection
         sel = doc.Selection
+        ' A suggestion still selected is replaced by the next word of the list
+        If sel.Text <> "" And sel.Text = previousSelection Then
+            SuggestNextCompletionWord()
+            Exit Sub
+        End If
         ' The caret position is saved because filling the list moves the selection through the
         ' whole document.
         sel.Cancel()

@@ -535,7 +535,8 @@ Public Module VSEditor
                         longestLine = lineIndex
                     End If
                 End If
-                linePoint0.LineDown(1)
+                ' The next row reads the next line, wherever moving words left the point.
+                linePoint0.MoveToLineAndOffset(CInt(selection.TopPoint.Line + lineIndex + 1), 1)
             Next lineIndex
 
             aligned = False

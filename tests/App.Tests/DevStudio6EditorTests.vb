@@ -76,11 +76,12 @@ Public Class DevStudio6EditorTests
     <InlineData("ifndefOut", "#ifndef ")>
     Public Sub PoundDefOutWrapsAndIndentsTheSelectedLines(ByVal name As String, ByVal directive As String)
         StartIde()
-        Dim doc = Open("a.cpp", L("int a;", "int b;", "int y;"))
+        Dim doc = Open("a.cpp", L("if (x) {", "    y();", "}", "int z;"))
+        Run("Edit.LineDownExtend")
         Run("Edit.LineDownExtend")
         Run("Edit.LineEndExtend")
         Run(Macro & name, "DEBUG")
-        Assert.Equal(vbLf & directive & "DEBUG" & vbLf & vbTab & "int a;" & vbCrLf & vbTab & "int b;" & vbLf & "#endif //DEBUG" & vbLf & vbCrLf & L("int y;"), Text(doc))
+        Assert.Equal(vbLf & directive & "DEBUG" & vbLf & vbTab & "if (x) {" & vbCrLf & vbTab & "    y();" & vbCrLf & vbTab & "}" & vbLf & "#endif //DEBUG" & vbLf & vbCrLf & L("int z;"), Text(doc))
     End Sub
 
     <Fact>

@@ -46,15 +46,24 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub LineEmUpAlignsTheFirstUnalignedColumn()
+    Public Sub LineEmUpAlignsTheFirstUnalignedColumnAndReturnsOnAnAlignedBlock()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a = 1;", "long bb = 22;", "char c = 3;", "x"))
-        Run("Edit.GoTo 4")
+        Dim doc = Open("a.cs", L("class A {", "    int a = 1;", "    string bb = 2;", "    long ccc = 3;", "}"))
+        Run("Edit.GoTo 5")
         Run("Edit.LineUpExtend")
         Run("Edit.LineUpExtend")
         Run("Edit.LineUpExtend")
         Run("Macros.Samples.VSEditor.LineEmUp")
-        Assert.Equal(L("int a   = 1;", "long bb = 22;", "char c  = 3;", "x"), Text(doc))
+        Assert.Equal(L("class A {", "    int    a = 1;", "    string bb = 2;", "    long   ccc = 3;", "}"), Text(doc))
+        ' The third run finds every column aligned; run on a thread of its own so that a run that
+        ' never returns fails the test.
+        Dim runs As New Threading.Thread(Sub()
+                                              Run("Macros.Samples.VSEditor.LineEmUp")
+                                              Run("Macros.Samples.VSEditor.LineEmUp")
+                                          End Sub) With {.IsBackground = True}
+        runs.Start()
+        Assert.True(runs.Join(30000), "LineEmUp did not return")
+        Assert.Equal(L("class A {", "    int    a   = 1;", "    string bb  = 2;", "    long   ccc = 3;", "}"), Text(doc))
     End Sub
 
     <Fact>
