@@ -30,6 +30,7 @@ Public Module Commands
             Case "edit.formatselection" : Selection.SmartFormat()
             Case "edit.find" : Ide.Find.ShowFind(args)
             Case "build.batchbuild" : Ide.Dte.SolutionObject.BatchBuild()
+            Case "build.solutionconfigurations" : Ide.Dte.SolutionObject.ChooseConfiguration(args)
             Case "view.output" : Ide.Dte.Windows.Item(EnvDTE.Constants.vsWindowKindOutput).Activate()
             Case "view.commandwindow" : Ide.Dte.Windows.Item(EnvDTE.Constants.vsWindowKindCommandWindow).Activate()
             Case Else : Throw New ArgumentException("Command """ & name & """ is not valid.")

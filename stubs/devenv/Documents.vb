@@ -69,7 +69,8 @@ Partial Public Class Document
     End Sub
 
     Public Sub Close(Optional ByVal Save As EnvDTE.vsSaveChanges = EnvDTE.vsSaveChanges.vsSaveChangesPrompt) Implements EnvDTE.Document.Close
-        If Save = EnvDTE.vsSaveChanges.vsSaveChangesPrompt AndAlso Not Saved Then
+        ' Any value but Yes and No asks, as vsSaveChangesPrompt does.
+        If Save <> EnvDTE.vsSaveChanges.vsSaveChangesYes AndAlso Save <> EnvDTE.vsSaveChanges.vsSaveChangesNo AndAlso Not Saved Then
             Select Case System.Windows.Forms.MessageBox.Show(Ide.MainForm, "Save changes to " & Name & "?", "Microsoft Visual Studio", System.Windows.Forms.MessageBoxButtons.YesNoCancel)
                 Case System.Windows.Forms.DialogResult.Yes : Me.Save()
                 Case System.Windows.Forms.DialogResult.Cancel : Return
@@ -79,7 +80,8 @@ Partial Public Class Document
         End If
         Ide.DocumentList.Remove(Me)
         Ide.WindowList.Remove(Window)
-        If Ide.ActiveWindow Is Window Then Ide.ActiveWindow = If(Ide.DocumentList.Count > 0, Ide.DocumentList.Last().Window, Nothing)
+        Ide.ActivationOrder.Remove(Me)
+        If Ide.ActiveWindow Is Window Then Ide.ActiveWindow = If(Ide.ActivationOrder.Count > 0, Ide.ActivationOrder.Last().Window, Nothing)
     End Sub
 
     ''' <summary>Writes the text to FileName, or to the document's own file, which it then is.</summary>

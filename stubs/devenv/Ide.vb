@@ -10,6 +10,8 @@ Public Module Ide
     Public DocumentList As List(Of Document)
     Public WindowList As List(Of Window)
     Public ActiveDocument As Document
+    ''' <summary>The open documents in the order they were last active, the active one last.</summary>
+    Public ActivationOrder As List(Of Document)
     Public OutputWindow As OutputWindow
     Public CommandWindow As CommandWindow
     Public StatusBar As StatusBar
@@ -21,6 +23,8 @@ Public Module Ide
     Public Tasks As List(Of String)
     Public Printed As System.Text.StringBuilder
     Public Settings As List(Of String)
+    ''' <summary>The references added to projects in the run, each "project: path".</summary>
+    Public ReferencesAdded As List(Of String)
     ''' <summary>Answers for the dialogs a macro opens, in order; with none queued, devenv reads
     ''' each answer from standard input.</summary>
     Public Answers As New Queue(Of String)
@@ -38,6 +42,7 @@ Public Module Ide
         MainForm.CreateControl()
         MainWindow = New Window("Microsoft Visual Studio", "{00000000-0000-0000-0000-000000000000}", Nothing)
         DocumentList = New List(Of Document)
+        ActivationOrder = New List(Of Document)
         OutputWindow = New OutputWindow()
         CommandWindow = New CommandWindow()
         StatusBar = New StatusBar()
@@ -47,6 +52,7 @@ Public Module Ide
         Tasks = New List(Of String)
         Printed = New System.Text.StringBuilder()
         Settings = New List(Of String)
+        ReferencesAdded = New List(Of String)
         WindowList = New List(Of Window) From {
             New Window("Output", EnvDTE.Constants.vsWindowKindOutput, Function() OutputWindow),
             New Window("Command Window", EnvDTE.Constants.vsWindowKindCommandWindow, Function() CommandWindow),
@@ -72,7 +78,11 @@ Public Module Ide
         End Get
         Set(ByVal value As Window)
             activeWin = value
-            If value IsNot Nothing AndAlso value.DocumentWindow IsNot Nothing Then ActiveDocument = value.DocumentWindow
+            If value IsNot Nothing AndAlso value.DocumentWindow IsNot Nothing Then
+                ActiveDocument = value.DocumentWindow
+                ActivationOrder.Remove(ActiveDocument)
+                ActivationOrder.Add(ActiveDocument)
+            End If
         End Set
     End Property
 
@@ -145,6 +155,7 @@ Public Module Ide
         Next
         If StatusBar.Text <> "" Then Section(out, "Status bar", StatusBar.Text)
         If Settings.Count > 0 Then Section(out, "Settings changed", String.Join(Environment.NewLine, Settings))
+        If ReferencesAdded.Count > 0 Then Section(out, "References added", String.Join(Environment.NewLine, ReferencesAdded))
         Return out.ToString()
     End Function
 
@@ -155,8 +166,9 @@ Public Module Ide
     End Sub
 
     ''' <summary>Shows each dialog a macro opens on standard output and answers it: an answer that
-    ''' names a button presses it; any other text goes into the dialog's first text field and
-    ''' presses its accept button; no answer at all cancels the dialog.</summary>
+    ''' names a button presses it; any other text goes into the dialog's first text field (a file
+    ''' dialog's relative name made full from the current folder) and presses its accept button; no
+    ''' answer at all cancels the dialog. A dialog that stays open after the press takes the next answer.</summary>
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If dialog Is MainForm OrElse Not dialog.Visible OrElse dialog.Tag Is "answered" Then Continue For
@@ -172,17 +184,27 @@ Public Module Ide
             If answer Is Nothing Then
                 dialog.DialogResult = DialogResult.Cancel
             ElseIf named IsNot Nothing Then
-                ' Pressed after this tick returns, so a dialog the press opens is answered too.
-                dialog.BeginInvoke(New MethodInvoker(AddressOf named.PerformClick))
+                Press(dialog, named)
             Else
                 ' An editable field first: a file dialog's file type list comes before its file name box.
                 Dim fields As List(Of Control) = controls.Where(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).ToList()
                 Dim field As Control = If(fields.FirstOrDefault(Function(c) Not TypeOf c Is ComboBox OrElse CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList), fields.FirstOrDefault())
+                ' Mono's file dialog would look for a relative name in the folder it last showed.
+                If controls.Any(Function(c) c.GetType().Name = "MWFFileView") Then answer = System.IO.Path.GetFullPath(answer)
                 If field IsNot Nothing Then field.Text = answer
                 Dim accept As IButtonControl = If(dialog.AcceptButton, buttons.FirstOrDefault(Function(b) {"OK", "Open", "Save"}.Contains(b.Text.Replace("&", ""))))
-                If accept IsNot Nothing Then dialog.BeginInvoke(New MethodInvoker(AddressOf accept.PerformClick)) Else dialog.DialogResult = DialogResult.OK
+                If accept IsNot Nothing Then Press(dialog, accept) Else dialog.DialogResult = DialogResult.OK
             End If
         Next
+    End Sub
+
+    ''' <summary>Presses the button after this tick returns, so a dialog the press opens is answered
+    ''' too; a dialog still open once the press is done is answered again.</summary>
+    Private Sub Press(ByVal dialog As Form, ByVal button As IButtonControl)
+        dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                 button.PerformClick()
+                                                 If dialog.DialogResult = DialogResult.None Then dialog.Tag = Nothing
+                                             End Sub))
     End Sub
 
     Private Function AllControls(ByVal parent As Control) As List(Of Control)

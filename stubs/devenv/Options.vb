@@ -180,7 +180,8 @@ Public Class FontsAndColorsItems
     ''' <summary>An item by name or by 1-based index.</summary>
     Public Function [Item](ByVal index As Object) As EnvDTE.ColorableItems Implements EnvDTE.FontsAndColorsItems.[Item]
         Dim found As ColorableItems = If(TypeOf index Is String, list.FirstOrDefault(Function(c) c.Name = CStr(index)), list.ElementAtOrDefault(CInt(index) - 1))
-        If found Is Nothing Then Throw New ArgumentException("The parameter is incorrect.")
+        ' An unknown name gives Nothing, which the style macros skip; an index out of range throws.
+        If found Is Nothing AndAlso Not TypeOf index Is String Then Throw New ArgumentException("The parameter is incorrect.")
         Return found
     End Function
 

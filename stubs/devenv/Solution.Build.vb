@@ -1,5 +1,17 @@
-' The IDE stand-in's Build.BatchBuild: the solution's projects built with the .NET SDK's `dotnet build`.
+' The IDE stand-in's Build.BatchBuild: the solution's projects built with the .NET SDK's `dotnet build`;
+' and the solution configuration that Build.SolutionConfigurations chooses.
 Partial Public Class Solution
+    ''' <summary>The solution configuration, each project's active configuration.</summary>
+    Public ActiveConfiguration As String = "Debug"
+
+    ''' <summary>Build.SolutionConfigurations name: the configuration box, among the projects' configurations.</summary>
+    Public Sub ChooseConfiguration(ByVal name As String)
+        Dim found As String = List.SelectMany(Function(p) p.ConfigurationNames()).FirstOrDefault(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
+        If found Is Nothing Then Throw New ArgumentException("The solution has no configuration """ & name & """.")
+        ActiveConfiguration = found
+        Ide.Setting("Solution configuration", found)
+    End Sub
+
     ''' <summary>Build.BatchBuild: each project in Debug and Release, output in the "Build" pane.</summary>
     Public Sub BatchBuild()
         Dim panes As EnvDTE.OutputWindowPanes = Ide.OutputWindow.OutputWindowPanes

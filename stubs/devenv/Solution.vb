@@ -1,3 +1,5 @@
+Imports System.Text.RegularExpressions
+
 ' The IDE stand-in's solution: projects loaded from project files or a macros folder, their items,
 ' configuration, and VSProject references.
 Partial Public Class Solution
@@ -265,6 +267,17 @@ Public Class Project
             Return vsProj
         End Get
     End Property
+
+    ''' <summary>The configurations the project file names (its Configurations property or its
+    ''' $(Configuration) conditions), else Debug and Release.</summary>
+    Public Function ConfigurationNames() As List(Of String)
+        Dim text As String = If(IsMacroProject OrElse Not System.IO.File.Exists(path), "", System.IO.File.ReadAllText(path))
+        Dim names As New List(Of String)
+        For Each m As Match In Regex.Matches(text, "<Configurations>([^<]*)</Configurations>|'\$\(Configuration\)(?:\|\$\(Platform\))?'\s*==\s*'([^|']+)")
+            names.AddRange((m.Groups(1).Value & ";" & m.Groups(2).Value).Split(";"c).Select(Function(n) n.Trim()).Where(Function(n) n <> ""))
+        Next
+        Return If(names.Count > 0, names.Distinct().ToList(), New List(Of String) From {"Debug", "Release"})
+    End Function
 
     Public ReadOnly Property ConfigurationManager() As EnvDTE.ConfigurationManager Implements EnvDTE.Project.ConfigurationManager
         Get
@@ -544,7 +557,7 @@ Public Class Configuration
 
     Public ReadOnly Property ConfigurationName() As String Implements EnvDTE.Configuration.ConfigurationName
         Get
-            Return "Debug"
+            Return Ide.Dte.SolutionObject.ActiveConfiguration
         End Get
     End Property
 
@@ -776,6 +789,7 @@ Public Class References
         If Not System.IO.Path.IsPathRooted(file) Then file = ""
         found = New Reference(Me, name, If(file = "", LocationOf(name), file))
         List.Add(found)
+        Ide.ReferencesAdded.Add(proj.Name & ": " & found.Path)
         If Not proj.IsMacroProject Then
             Dim doc As XDocument = XDocument.Load(proj.FileName)
             Dim ns As XNamespace = doc.Root.Name.Namespace

@@ -44,12 +44,17 @@ Public Class FindTests
     End Sub
 
     <Fact>
-    Public Sub SaveBackupWritesTheBufferBesideTheUntouchedFile()
-        Dim doc As Devenv.Document = OpenFruit("Edit.SelectAll", "Edit.MakeUppercase")
+    Public Sub SaveBackupWritesTheBufferBesideTheUntouchedFileWhichIsActiveAgain()
+        Dim doc As Devenv.Document = OpenFruit()
+        Open("b.txt", "b")
+        doc.Activate()
+        Run("Edit.SelectAll")
+        Run("Edit.MakeUppercase")
         Run("Macros.Samples.VSEditor.SaveBackup")
         Assert.Equal(Fruit.ToUpper(), File.ReadAllText(Path.Combine(Folder, "a.txt.bak")))
         Assert.Equal(Fruit, File.ReadAllText(Path.Combine(Folder, "a.txt")))
-        Assert.Same(doc, Assert.Single(Devenv.Ide.DocumentList))
+        Assert.Equal(2, Devenv.Ide.DocumentList.Count)
+        Assert.Same(doc, Devenv.Ide.ActiveDocument)
     End Sub
 
     <Fact>
@@ -99,13 +104,16 @@ Public Class FindTests
     End Sub
 
     <Fact>
-    Public Sub AutoCompleteFromFileCompletesFromAWordFurtherOn()
+    Public Sub AutoCompleteFromFileSuggestsEachOtherWordInTurn()
         StartIde()
-        Dim doc As Devenv.Document = Open("a.cpp", "{" & vbCrLf & "fo" & vbCrLf & "    int foobar = 1;" & vbCrLf & "}")
+        Dim rest As String = vbCrLf & "    int counterValue = 0;" & vbCrLf & "    int countdown = 1;" & vbCrLf & "}"
+        Dim doc As Devenv.Document = Open("a.cpp", "{" & vbCrLf & "    cou" & rest)
         Run("Edit.GoTo 2")
         Run("Edit.LineEnd")
-        Run("Macros.Samples.DevStudio6Editor.AutoCompleteFromFile")
-        Assert.Equal("{" & vbCrLf & "foobar" & vbCrLf & "    int foobar = 1;" & vbCrLf & "}", Text(doc))
+        For Each word As String In {"counterValue", "countdown", "counterValue"}
+            Run("Macros.Samples.DevStudio6Editor.AutoCompleteFromFile")
+            Assert.Equal("{" & vbCrLf & "    " & word & rest, Text(doc))
+        Next
     End Sub
 
     <Fact>
@@ -118,13 +126,15 @@ Public Class FindTests
     End Sub
 
     <Fact>
-    Public Sub CloseExceptActiveLeavesTheActiveDocument()
+    Public Sub CloseExceptActiveLeavesTheActiveDocumentAndAsksToSaveTheOthers()
         StartIde()
-        Open("a.txt", "a")
+        Open("a.txt", "a").TextDocument.TextSelection.Text = "new "
         Dim b As Devenv.Document = Open("b.txt", "b")
-        Open("c.txt", "c")
+        Open("c.txt", "c").TextDocument.TextSelection.Text = "new "
         b.Activate()
-        Run("Macros.Samples.DevStudio6Editor.CloseExceptActive")
+        Run("Macros.Samples.DevStudio6Editor.CloseExceptActive", "Yes", "No")
         Assert.Same(b, Assert.Single(Devenv.Ide.DocumentList))
+        Assert.Equal("new a", File.ReadAllText(Path.Combine(Folder, "a.txt")))
+        Assert.Equal("c", File.ReadAllText(Path.Combine(Folder, "c.txt")))
     End Sub
 End Class

@@ -3,8 +3,9 @@
 Public Module MacroHost
     Public Folder As String
 
-    ''' <summary>A fresh IDE with a new empty working folder.</summary>
+    ''' <summary>A fresh IDE with a new empty working folder, and no answers left by an earlier test.</summary>
     Public Sub StartIde()
+        Devenv.Ide.Answers.Clear()
         Folder = Path.Combine(Path.GetTempPath(), "macrotest-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
         Devenv.Ide.Start()
@@ -22,11 +23,24 @@ Public Module MacroHost
             Devenv.Ide.Answers.Enqueue(answer)
         Next
         Dim space As Integer = command.IndexOf(" "c)
-        If space < 0 Then
-            Devenv.Ide.Dte.ExecuteCommand(command)
-        Else
-            Devenv.Ide.Dte.ExecuteCommand(command.Substring(0, space), command.Substring(space + 1))
-        End If
+        ' Should a dialog be left unanswered, the guard cancels the open dialogs after a minute, so
+        ' that the test fails rather than waits for ever.
+        Using guard As New Threading.Timer(AddressOf CancelDialogs, Nothing, 60000, -1)
+            If space < 0 Then
+                Devenv.Ide.Dte.ExecuteCommand(command)
+            Else
+                Devenv.Ide.Dte.ExecuteCommand(command.Substring(0, space), command.Substring(space + 1))
+            End If
+        End Using
+    End Sub
+
+    Private Sub CancelDialogs(ByVal state As Object)
+        Devenv.Ide.MainForm.BeginInvoke(New Windows.Forms.MethodInvoker(
+            Sub()
+                For Each dialog As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().Where(Function(f) f IsNot Devenv.Ide.MainForm).ToList()
+                    dialog.DialogResult = Windows.Forms.DialogResult.Cancel
+                Next
+            End Sub))
     End Sub
 
     ''' <summary>Runs the command as Run does and returns what devenv printed, its dialogs among it.</summary>

@@ -82,9 +82,19 @@ Public Class OptionsTests
         StartFresh()
         Dim file As String = Path.Combine(Folder, "mine.vss8")
         Run("Macros.Torlara.StyleManager.SaveSettings", file, "OK")
+        ' An item that the editor does not know, before those it does, is skipped.
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("<FontColorItem name=""Plain Text""", "<FontColorItem name=""Brace Matching"" foreground=""Red"" background=""White"" bold=""False"" /><FontColorItem name=""Plain Text"""))
         Run("Macros.Samples.Accessibility.IncreaseTextEditorFontSize")
         Run("Macros.Samples.Accessibility.ToggleTextEditorGrayScale")
-        Run("Macros.Torlara.StyleManager.LoadSettings", file, "OK")
+        ' The file dialog refuses a missing file and takes the next answer; a relative name is in
+        ' the current folder.
+        Dim cwd As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Folder
+        Try
+            Run("Macros.Torlara.StyleManager.LoadSettings", "missing.vss8", "OK", "mine.vss8", "OK")
+        Finally
+            Environment.CurrentDirectory = cwd
+        End Try
         Assert.Equal(10S, Opt("FontsAndColors", "TextEditor", "FontSize"))
         Assert.Equal("FF0000 on FFFFFF", Colors("Keyword"))
     End Sub

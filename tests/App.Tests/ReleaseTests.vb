@@ -39,12 +39,14 @@ Public Class ReleaseTests
         Put(user & "/src/BuildVC70/s_build.bat", "printf 'Сборка %s %s\na(1) : error C1: нет\na(2) : warning C2: x\n0 error(s), 0 warning(s)\n' $1 $2 | iconv -f UTF-8 -t CP866 >s.tmp; mv s.tmp s_build.txt")
         Directory.CreateDirectory(Path.Combine(Folder, "J:"))
         Diagnostics.Process.Start("ln", "-s " & user & " " & Path.Combine(Folder, "J:/papyrus")).WaitForExit()
-        Devenv.Ide.LoadProject(Put("App/App.csproj", "<Project />"))
+        Devenv.Ide.LoadProject(Put("App/App.csproj", "<Project><PropertyGroup><Configurations>Debug;Ship</Configurations></PropertyGroup></Project>"))
+        Assert.ThrowsAny(Of Exception)(Sub() Run("Build.SolutionConfigurations Release"))
+        Run("Build.SolutionConfigurations Ship")
         ' Should the script not run, a log written later ends the macro's wait, and the test fails.
         Using guard As New Threading.Timer(Sub(s) IO.File.WriteAllText(user & "/src/BuildVC70/s_build.txt", "timed out"), Nothing, 60000, -1)
             Run("Macros.RunMacros.RunRemote.remote_build")
         End Using
-        Assert.Contains(vbCr & "Сборка /build Debug" & vbCr & "a(1) : error C1: нет" & vbCr & "a(2) : warning C2: x" & vbCr & "0 error(s), 0 warning(s)" & vbCr & "ЗАТРАЧЕННОЕ ВРЕМЯ: 00:00:0", Pane("Удаленная сборка"))
+        Assert.Contains(vbCr & "Сборка /build Ship" & vbCr & "a(1) : error C1: нет" & vbCr & "a(2) : warning C2: x" & vbCr & "0 error(s), 0 warning(s)" & vbCr & "ЗАТРАЧЕННОЕ ВРЕМЯ: 00:00:0", Pane("Удаленная сборка"))
         Assert.Equal({"High ERROR: a(1) : error C1: нет", "Medium WARNING: a(2) : warning C2: x"}, Devenv.Ide.Tasks)
     End Sub
 

@@ -47,6 +47,7 @@ Public Class SolutionTests
         End Try
         Assert.True(File.Exists(dll))
         Assert.Equal(dll, Devenv.Ide.MacrosIde.Solution.Projects.Item("Samples").Object.References.Item("TestLib").Path)
+        Assert.Contains("=== References added ===" & Environment.NewLine & "Samples: " & dll & Environment.NewLine, Devenv.Ide.Report())
     End Sub
 
     <Fact>

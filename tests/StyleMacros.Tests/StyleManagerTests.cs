@@ -22,6 +22,8 @@ public class StyleManagerTests
 		var page = Devenv.Ide.Dte.get_Properties("FontsAndColors", "TextEditor");
 		var keyword = ((EnvDTE.FontsAndColorsItems)page.Item("FontsAndColorsItems").Object).Item("Keyword");
 		Run("SaveSettings", file, "OK");
+		// An item that the editor does not know, before those it does, is skipped.
+		File.WriteAllText(file, File.ReadAllText(file).Replace("<FontColorItem name=\"Plain Text\"", "<FontColorItem name=\"Brace Matching\" foreground=\"Red\" background=\"White\" bold=\"False\" /><FontColorItem name=\"Plain Text\""));
 		page.Item("FontSize").Value = 14;
 		keyword.Foreground = 0;
 		Run("LoadSettings", file, "OK");
