@@ -40,9 +40,9 @@ Namespace Samples
             fontProperties = DTE.Properties("FontsAndColors", "TextEditor")
             [property] = fontProperties.Item("FontSize")
 
-            ' Only the current size is checked, before 2 is taken off. 4 becomes 2, 3 becomes 1,
-            ' and 2 or less stays unchanged.
-            If [property].Value >= minimumSupportedEditorSize Then
+            ' The size is lowered only while the result stays at or above the minimum, so 4 and 3
+            ' stay unchanged.
+            If [property].Value - fontSizeIncrement >= minimumSupportedEditorSize Then
                 ' bump down font size
 
                 [property].Value = [property].Value - fontSizeIncrement
@@ -64,7 +64,7 @@ Namespace Samples
             ' On first use the key is created with the flag at 0, so the first toggle switches to
             ' grayscale.
             If subAccessKey Is Nothing Then
-                accessKey.CreateSubKey("Accessibility")
+                accessKey.CreateSubKey("Accessibility").Close()
                 subAccessKey = accessKey.OpenSubKey("Accessibility", True)
                 subAccessKey.SetValue("TextEditorInGrayScale", CInt(0))
             End If
@@ -107,6 +107,8 @@ Namespace Samples
                 ' now shown.
                 subAccessKey.SetValue("TextEditorInGrayScale", CInt(1))
             End If
+            subAccessKey.Close()
+            accessKey.Close()
         End Sub
 
         'Turns off auto-hide and docking for all Tool Windows in the environment

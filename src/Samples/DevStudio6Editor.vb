@@ -246,8 +246,8 @@ Public Module DevStudio6Editor
                 Loop
                 ' Add linefeed and // to remainder of comment.
                 Comment = "//" & NewComment & Trim(Comment)
-                ' Remove trailing */.
-                Comment = Left(Comment, InStr(Comment, "*/") - 1)
+                ' Remove trailing */, where the selection holds one.
+                If InStr(Comment, "*/") <> 0 Then Comment = Left(Comment, InStr(Comment, "*/") - 1)
             End If
 
             ' Delete the current selection.
@@ -581,7 +581,7 @@ Public Module DevStudio6Editor
                 ' b)".
                 tmpStr = Left(FctName, ParenLoc)
                 FctName = Right(FctName, Len(FctName) - Len(tmpStr))
-                Trim(tmpStr)
+                tmpStr = Trim(tmpStr)
                 If InStr(tmpStr, " ") <> 0 Then
                     RetType = RetType & Left(tmpStr, InStr(tmpStr, " "))
                     tmpStr = Right(tmpStr, Len(tmpStr) - InStr(tmpStr, " "))
@@ -789,7 +789,7 @@ Public Module DevStudio6Editor
         docName = _ApplicationObjects.DTE.ActiveDocument.Name
 
         ' See whether the file has an extension
-        If docName = "" Then
+        If InStr(docName, ".") = 0 Then
             If MsgBox("The file you are working with does not have a file extension." & vbLf & "Are you sure this is a C/C++ header file?", vbYesNo) = vbNo Then
                 Exit Sub
             End If

@@ -185,8 +185,8 @@ Public Module MakeAddin
                 objSelection.MoveToPoint(objProjCodeElem.GetStartPoint(EnvDTE.vsCMPart.vsCMPartWhole))
                 objSelection.EndOfLine()
 
-                'If the first code element is a class...
-                If macroProjItems.FileCodeModel.CodeElements.Item(1).Kind = vsCMElement.vsCMElementClass Then
+                'If the type named like the item is a class...
+                If objProjCodeElem.Kind = vsCMElement.vsCMElementClass Then
                     objSelection.Insert(vbLf & vbTab & "public shared DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)
                 Else
                     objSelection.Insert(vbLf & vbTab & "public Dim DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)

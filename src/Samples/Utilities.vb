@@ -162,6 +162,7 @@ Public Module Utilities
                     ' "bin" is appended directly, so the registry value must end with a backslash,
                     ' as in "...\v2.0\" giving "...\v2.0\bin".
                     dotnetsdkloc = dotnetsdkkey.GetValue("SDKInstallRootv2.0", "") & "bin"
+                    dotnetsdkkey.Close()
                 End If
                 ' A missing key or an empty registry value leaves only "bin": no SDK path was found.
                 If dotnetsdkloc = "bin" Then

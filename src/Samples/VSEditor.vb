@@ -669,18 +669,22 @@ Public Module VSEditor
                         ep.Insert(vbCrLf + pointComm)
                     Else
                         ' A single first word is already too long, so the break goes after it. If
-                        ' nothing follows that word, the line stays long.
+                        ' nothing follows that word, the line stays long and the next line is handled.
                         ep.MoveToLineAndOffset(ep.Line, pointComm.Length + 1)
                         MoveWordRight(ep)
                         If (ep.LineCharOffset <> ep.LineLength + 1) Then
                             ep.Insert(vbCrLf + pointComm)
+                        Else
+                            If ep.Line = doc.EndPoint.Line Then Exit Do
+                            ep.LineDown()
                         End If
                     End If
                 Else
                     'perhaps another line can fit on this line and below.
                     in_between = col - ep.DisplayColumn
                     ' in_between is the free room. For example, col 80 with the line ending at
-                    ' column 61 leaves 19.
+                    ' column 61 leaves 19. The last line of the document has no next line.
+                    If ep.Line = doc.EndPoint.Line Then Exit Do
                     ep.LineDown()
 
                     If (IsOnNonEmptyCommentLine(ep, pointComm)) Then 'if we can try to put something on the current line, aka it has something there/is not empty
@@ -696,15 +700,16 @@ Public Module VSEditor
                         indexOfLastCharAdded = ep.LineCharOffset
                         Dim startLine As Integer = ep.Line
                         ' Keeps moving while the next word would still start within the free room.
-                        ' indexOfLastCharAdded ends at the last word start that fits.
-                        Do While ((ep.DisplayColumn - startDisplay <= in_between) And (startLine = ep.Line))
+                        ' indexOfLastCharAdded ends at the last word start that fits. The end of the
+                        ' document ends the line as the next line's start does.
+                        Do While ((ep.DisplayColumn - startDisplay <= in_between) And (startLine = ep.Line) And Not ep.AtEndOfDocument)
                             indexOfLastCharAdded = ep.LineCharOffset
                             MoveWordRight(ep)
                         Loop
 
                         'now we know where to take the last word from and where exactly to make a new line...
 
-                        If (startLine < ep.Line) Then
+                        If (startLine < ep.Line Or (ep.AtEndOfDocument And ep.DisplayColumn - startDisplay <= in_between)) Then
                             ' The whole next line fits. Its text after the prefix is appended, and
                             ' the line is deleted together with its line break, which is the + 1.
                             ' ep stays on the merged line so it is checked again.
@@ -730,8 +735,9 @@ Public Module VSEditor
                                 ep.Insert(" " + textToFix)
                                 ep.LineDown()
                             Else
-                                ' Not even the first word fits, so that line is handled next.
-                                ep.LineDown()
+                                ' Not even the first word fits, so that line, where ep already
+                                ' stands, is handled next.
+                                ep.StartOfLine()
                             End If
                         End If
                     End If

@@ -49,6 +49,10 @@ Public Class DevStudio6EditorTests
         Run("Edit.LineEndExtend")
         Run(Macro & "ToggleCommentStyle")
         Assert.Equal(L("int a; /* first*/", "//second "), Text(doc))
+        Dim unclosed = Open("b.cpp", L("/* open", "int b;"))
+        Run("Edit.LineEndExtend")
+        Run(Macro & "ToggleCommentStyle")
+        Assert.Equal(L("//open", "int b;"), Text(unclosed))
     End Sub
 
     <Fact>
@@ -60,15 +64,17 @@ Public Class DevStudio6EditorTests
         Assert.Equal(L("// a.cpp", "// header") & entry & L("int a;"), System.Text.RegularExpressions.Regex.Replace(Text(doc), "Revised on [^\n]+", "Revised on (now)"))
     End Sub
 
-    <Fact>
-    Public Sub AddFunctionDescriptionListsBothParameters()
+    <Theory>
+    <InlineData("int Foo(int a, char b);")>
+    <InlineData("int Foo (int a, char b);")>
+    Public Sub AddFunctionDescriptionListsBothParameters(ByVal prototype As String)
         StartIde()
-        Dim doc = Open("a.cpp", L("int x;", "int Foo(int a, char b);"))
+        Dim doc = Open("a.cpp", L("int x;", prototype))
         Run("Edit.GoTo 2")
         Run("Edit.LineEndExtend")
         Run(Macro & "AddFunctionDescription")
         Assert.Equal("int x;" & vbCrLf & vbLf & "// Function name   : Foo" & vbLf & "// Description     : " & vbLf & "// Return type     : int " & vbLf &
-            "// Argument        : int a" & vbLf & "// Argument        : char b" & vbLf & vbLf & L("int Foo(int a, char b);"), Text(doc))
+            "// Argument        : int a" & vbLf & "// Argument        : char b" & vbLf & vbLf & L(prototype), Text(doc))
     End Sub
 
     <Theory>

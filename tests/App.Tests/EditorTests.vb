@@ -85,6 +85,25 @@ Public Class EditorTests
         Run("Macros.Samples.VSEditor.SetFillColumn 30")
         Run("Macros.Samples.VSEditor.FillCommentParagraph")
         Assert.Equal(L("x", "    // one two three four", "    // five six seven eight ", "    // nine ten", "y"), Text(doc))
+        ' A next line whose first word does not fit is filled in its turn.
+        Dim nextLine = Open("b.cs", L("// aaaa bbbb cccc", "// dddddd eeeeee ffffff gggggg", "// h", "y"))
+        Run("Macros.Samples.VSEditor.SetFillColumn 20")
+        Run("Macros.Samples.VSEditor.FillCommentParagraph")
+        Assert.Equal(L("// aaaa bbbb cccc", "// dddddd eeeeee ", "// ffffff gggggg h", "y"), Text(nextLine))
+        ' A word longer than the fill column, and a paragraph that ends the document: run on a
+        ' thread of its own so that a run that never returns fails the test.
+        Dim longWord = Open("c.cs", L("x", "// averyveryverylongword", "// bbb ccc ddd eee fff", "y"))
+        Dim atEnd As Devenv.Document = Nothing
+        Dim runs As New Threading.Thread(Sub()
+                                              Run("Edit.GoTo 2")
+                                              Run("Macros.Samples.VSEditor.FillCommentParagraph")
+                                              atEnd = Open("d.cs", "// aaa bbb" & vbCrLf & "// ccc")
+                                              Run("Macros.Samples.VSEditor.FillCommentParagraph")
+                                          End Sub) With {.IsBackground = True}
+        runs.Start()
+        Assert.True(runs.Join(30000), "FillCommentParagraph did not return")
+        Assert.Equal(L("x", "// averyveryverylongword", "// bbb ccc ddd eee ", "// fff", "y"), Text(longWord))
+        Assert.Equal(L("// aaa bbb ccc"), Text(atEnd))
     End Sub
 
     <Fact>

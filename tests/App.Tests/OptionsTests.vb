@@ -18,14 +18,14 @@ Public Class OptionsTests
     End Function
 
     <Fact>
-    Public Sub FontSizeStepsByTwoAndStopsBelowThree()
+    Public Sub FontSizeStepsByTwoAndNeverGoesBelowThree()
         StartFresh()
         Run("Macros.Samples.Accessibility.IncreaseTextEditorFontSize")
         Assert.Equal(12S, Opt("FontsAndColors", "TextEditor", "FontSize"))
         For i As Integer = 1 To 6
             Run("Macros.Samples.Accessibility.DecreaseTextEditorFontSize")
         Next
-        Assert.Equal(2S, Opt("FontsAndColors", "TextEditor", "FontSize"))
+        Assert.Equal(4S, Opt("FontsAndColors", "TextEditor", "FontSize"))
         Run("Macros.Samples.Accessibility.UpdateTextEditorFontSizeToMatchDisplayProperties")
         Assert.Equal(CShort(System.Windows.Forms.SystemInformation.MenuFont.GetHeight() - 3), Opt("FontsAndColors", "TextEditor", "FontSize"))
     End Sub

@@ -69,6 +69,7 @@ Public Class SolutionTests
         Dim macros As String = Path.Combine(Folder, "macros", "MyMacros")
         Directory.CreateDirectory(macros)
         File.WriteAllText(Path.Combine(macros, "Tools.vb"), "Public Module Tools" & vbCrLf & "    Public Sub Hello()" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf)
+        File.WriteAllText(Path.Combine(macros, "Shapes.vb"), "Public Enum Kind" & vbCrLf & "    Round" & vbCrLf & "End Enum" & vbCrLf & "Public Class Shapes" & vbCrLf & "End Class" & vbCrLf)
         Environment.SetEnvironmentVariable("DEVENV_MACROS", Path.GetDirectoryName(macros))
         Try
             Devenv.Ide.Start()
@@ -86,6 +87,8 @@ Public Class SolutionTests
         Assert.Contains("AddNamedCommand(objAddIn, ""Hello""", connect)
         Assert.Contains("If commandName = ""MyAddin.Connect.Hello""", connect)
         Assert.Contains("Public Sub Hello()", Text(Devenv.Ide.DocumentList.First(Function(d) d.Name = "Tools.vb")))
+        ' The class's field is shared, as Exec sets it through the class name.
+        Assert.Contains("Public Class Shapes" & vbLf & vbTab & "public shared DTE", Text(Devenv.Ide.DocumentList.Last(Function(d) d.Name = "Shapes.vb")))
         Assert.Contains("<Reference Include=""Microsoft.Vsa"">", File.ReadAllText(proj))
     End Sub
 End Class
