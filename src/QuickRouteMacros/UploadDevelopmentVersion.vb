@@ -34,29 +34,30 @@ Public Module UploadDevelopmentVersion
     End Sub
 
     Public Sub C_Upload()
-        UploadFileUsingFTP("ftp://www.routedownloads.example/quickroute/download/QuickRoute_" & GetVersion("C:\dev\QuickRoute\trunk\QuickRoute.UI").ToString & "_Setup.msi", "C:\dev\QuickRoute\trunk\QuickRoute.Setup\Release\QuickRoute.Setup.msi", "<ftp-user>", "<ftp-password>")
-        ' An upload error is caught and shown in a message box, so the page update and the success
-        ' message still run.
+        ' An upload error is shown in a message box, and the page is then left as it is.
+        If Not UploadFileUsingFTP("ftp://www.routedownloads.example/quickroute/download/QuickRoute_" & GetVersion("C:\dev\QuickRoute\trunk\QuickRoute.UI").ToString & "_Setup.msi", "C:\dev\QuickRoute\trunk\QuickRoute.Setup\Release\QuickRoute.Setup.msi", "<ftp-user>", "<ftp-password>") Then Exit Sub
         SetDevelopmentVersionOnWebpage(GetVersion("C:\dev\QuickRoute\trunk\QuickRoute.UI"))
         MsgBox("Succeeded!")
     End Sub
 
 #Region " Upload file using FTP "
-    Private Sub UploadFileUsingFTP(ByVal CompleteFTPPath As String, ByVal CompleteLocalPath As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "")
+    Private Function UploadFileUsingFTP(ByVal CompleteFTPPath As String, ByVal CompleteLocalPath As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "") As Boolean
+        'Create an instance of the WebClient object, pass the username, and password
+        Dim client As New WebClient()
         Try
-            'Create an instance of the WebClient object, pass the username, and password
-            Dim client As New WebClient()
             client.Credentials = New System.Net.NetworkCredential(UName, PWD)
 
             'Make the actual call to the FTP Site to upload the file...
             client.UploadFile(CompleteFTPPath, CompleteLocalPath)
-
-            'Clean up!
-            client.Dispose()
+            Return True
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Return False
+        Finally
+            'Clean up!
+            client.Dispose()
         End Try
-    End Sub
+    End Function
 #End Region
 
     Private Sub SetDevelopmentVersionOnWebpage(ByVal version As System.Version)
@@ -67,17 +68,17 @@ Public Module UploadDevelopmentVersion
 
     Private Function GetVersion(ByVal projectFolder As String) As System.Version
         Dim versionString As String
-        Dim sr As StreamReader = New StreamReader(projectFolder & "\Properties\AssemblyInfo.cs")
-        Dim line As String
-        Do Until sr.EndOfStream
-            line = sr.ReadLine
-            If line.Contains("AssemblyVersion") Then
-                versionString = line.Substring(line.IndexOf("""") + 1, line.LastIndexOf("""") - line.IndexOf("""") - 1)
-                GetVersion = New System.Version(versionString)
-                Exit Do
-            End If
-        Loop
-        sr.Close()
+        Using sr As StreamReader = New StreamReader(projectFolder & "\Properties\AssemblyInfo.cs")
+            Dim line As String
+            Do Until sr.EndOfStream
+                line = sr.ReadLine
+                If line.Contains("AssemblyVersion") Then
+                    versionString = line.Substring(line.IndexOf("""") + 1, line.LastIndexOf("""") - line.IndexOf("""") - 1)
+                    GetVersion = New System.Version(versionString)
+                    Exit Do
+                End If
+            Loop
+        End Using
     End Function
 
     Private Sub SetVersion(ByVal version As System.Version, ByVal projectFolder As String)

@@ -86,11 +86,14 @@ Public Class ReleaseTests
     <Fact>
     Public Sub UploadSendsTheSetupAndSetsTheDevelopmentVersion()
         MakeTrunk()
-        Dim msi As String = Put(Trunk & "QuickRoute.Setup/Release/QuickRoute.Setup.msi", New String("m"c, 70000))
         Dim exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/routedownloads/bin/Debug/net48/routedownloads.exe"))
         Dim server As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & exe & """") With {.WorkingDirectory = Folder, .UseShellExecute = False, .RedirectStandardOutput = True})
         Try
             server.StandardOutput.ReadLine() ' it listens
+            ' With no setup to send, the upload fails and the page keeps the version it had.
+            Assert.DoesNotContain("Succeeded!", Shown("Macros.QuickRouteMacros.UploadDevelopmentVersion.C_Upload", "OK"))
+            Assert.DoesNotContain("Development version: 2.3.0", New Net.WebClient().DownloadString("http://www.routedownloads.example/quickroute/download/"))
+            Dim msi As String = Put(Trunk & "QuickRoute.Setup/Release/QuickRoute.Setup.msi", New String("m"c, 70000))
             Assert.Contains("[dialog] App: Succeeded!", Shown("Macros.QuickRouteMacros.UploadDevelopmentVersion.C_Upload", "OK"))
             Assert.Equal(IO.File.ReadAllText(msi), IO.File.ReadAllText(Path.Combine(Folder, "routedownloads/quickroute/download/QuickRoute_2.3.0.0_Setup.msi")))
             Assert.Contains("Development version: 2.3.0", New Net.WebClient().DownloadString("http://www.routedownloads.example/quickroute/download/"))
