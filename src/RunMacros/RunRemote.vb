@@ -22,6 +22,7 @@ Public Module RunRemote
     Private Const ppSubPath As String = "\papyrus\src\BuildVC70\"
     Private Const switchBuild As String = "/build"
     Private Const switchReBuild As String = "/rebuild"
+    Private Const logWaitMinutes As Integer = 120
 
     Sub remote_build()
         Dim newswitch As String
@@ -64,12 +65,14 @@ Public Module RunRemote
 
             objStartup.SetPropertyValue("CommandLine", strQuery)
             objStartup.SetPropertyValue("CurrentDirectory", usersRemoteDir & UserName & ppSubPath)
+            ' The log of an earlier build goes first, so that only this build's log ends the wait.
+            Delete(userLocalDir + ppSubPath + buildLog)
             StartTimeT = Microsoft.VisualBasic.TimeOfDay
             objSWbemObjectSet.InvokeMethod("Create", objStartup, Nothing)
         Catch ex As Exception
-            ' After a failed launch the message is shown and the code still goes on to wait for
-            ' the log.
+            ' After a failed launch the message is shown and there is no log to wait for.
             MsgBox("Не получилось запустить удаленный процесс на " & serverName & ", потому что: " & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Ошибка")
+            Exit Sub
         End Try
 
         ' Each run adds a new pane, named by the switch.
@@ -85,8 +88,9 @@ Public Module RunRemote
                                 " ЭТО МОЖЕТ ЗАНЯТЬ НЕСКОЛЬКО МИНУТ...")
         fileExists = False
         ' Opening the log for writing works only when no other process holds it, which ends the
-        ' wait. Polls every 1024 ms with no upper limit.
-        While Not fileExists
+        ' wait. Polls every 1024 ms for at most logWaitMinutes.
+        Dim waitStart As Date = Now
+        While Not fileExists And Now.Subtract(waitStart).TotalMinutes < logWaitMinutes
             Dim eRemote As Exception
             Try
                 If Exists(userLocalDir + ppSubPath + buildLog) Then
@@ -98,6 +102,10 @@ Public Module RunRemote
             End Try
             Sleep(1024)
         End While
+        If Not fileExists Then
+            myOutput.OutputString(vbCr & "ФАЙЛ ВЫВОДА НЕ ПОЯВИЛСЯ ЗА " & logWaitMinutes & " МИНУТ" & vbCr)
+            Exit Sub
+        End If
         myOutput.OutputString("Время окончания: " & Today() & " " & TimeOfDay() & vbCr)
 
         'show build events

@@ -35,11 +35,25 @@ Public Class ReleaseTests
     <Fact>
     Public Sub RemoteBuildShowsTheLogWithErrorsAndWarningsAsTasks()
         StartOnDrives()
+        Devenv.Ide.LoadProject(Put("App/App.csproj", "<Project><PropertyGroup><Configurations>Debug;Ship</Configurations></PropertyGroup></Project>"))
+        ' With no cmd on the build host's PATH the build cannot start, and the macro ends after
+        ' saying so. Should it wait for a log instead, one written later ends the wait.
+        Dim pathWas As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", "/usr/bin:/bin")
+        Try
+            Using guard As New Threading.Timer(Sub(s) Put("J:/papyrus/src/BuildVC70/s_build.txt", "never started"), Nothing, 30000, -1)
+                Assert.Contains("Не получилось запустить удаленный процесс", Shown("Macros.RunMacros.RunRemote.remote_build", "OK"))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PATH", pathWas)
+        End Try
+        Assert.DoesNotContain(Devenv.Ide.OutputWindow.Panes.List, Function(p) p.Name = "Удаленная сборка")
         Dim user As String = Path.Combine(Folder, "D:/develop/locals", Environment.UserName, "papyrus")
-        Put(user & "/src/BuildVC70/s_build.bat", "printf 'Сборка %s %s\na(1) : error C1: нет\na(2) : warning C2: x\n0 error(s), 0 warning(s)\n' $1 $2 | iconv -f UTF-8 -t CP866 >s.tmp; mv s.tmp s_build.txt")
+        Put(user & "/src/BuildVC70/s_build.bat", "sleep 2; printf 'Сборка %s %s\na(1) : error C1: нет\na(2) : warning C2: x\n0 error(s), 0 warning(s)\n' $1 $2 | iconv -f UTF-8 -t CP866 >s.tmp; mv s.tmp s_build.txt")
+        ' The log of an earlier build, still there while this one runs, is not taken for its log.
+        Put(user & "/src/BuildVC70/s_build.txt", "old build")
         Directory.CreateDirectory(Path.Combine(Folder, "J:"))
         Diagnostics.Process.Start("ln", "-s " & user & " " & Path.Combine(Folder, "J:/papyrus")).WaitForExit()
-        Devenv.Ide.LoadProject(Put("App/App.csproj", "<Project><PropertyGroup><Configurations>Debug;Ship</Configurations></PropertyGroup></Project>"))
         Assert.ThrowsAny(Of Exception)(Sub() Run("Build.SolutionConfigurations Release"))
         Run("Build.SolutionConfigurations Ship")
         ' Should the script not run, a log written later ends the macro's wait, and the test fails.
@@ -47,6 +61,7 @@ Public Class ReleaseTests
             Run("Macros.RunMacros.RunRemote.remote_build")
         End Using
         Assert.Contains(vbCr & "Сборка /build Ship" & vbCr & "a(1) : error C1: нет" & vbCr & "a(2) : warning C2: x" & vbCr & "0 error(s), 0 warning(s)" & vbCr & "ЗАТРАЧЕННОЕ ВРЕМЯ: 00:00:0", Pane("Удаленная сборка"))
+        Assert.DoesNotContain("old build", Pane("Удаленная сборка"))
         Assert.Equal({"High ERROR: a(1) : error C1: нет", "Medium WARNING: a(2) : warning C2: x"}, Devenv.Ide.Tasks)
     End Sub
 
