@@ -96,6 +96,7 @@ Public Module Perforce
         Else
             EZRunCommand = True
         End If
+        pProcess.Dispose()
     End Function
 
     ''' <summary>
