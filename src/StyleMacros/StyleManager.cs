@@ -3,6 +3,7 @@ using System.Collections;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System.Text;
+using System.Globalization;
 using System.IO;
 using System.Xml;
 using System.Drawing;
@@ -65,6 +66,8 @@ namespace StyleMacros
 				if (LoadFileDialog.ShowDialog(parentWnd) == DialogResult.OK) {
 					string FileName = LoadFileDialog.FileName;
 					var styles = StyleManager.StyleSchema.DeSerializeFromFile(FileName);
+					if (styles == null)
+						throw new FormatException(FileName + " holds no Styles/Style element.");
 					styles.ApplyToApplication();
 					Interaction.MsgBox("Load Finish");
 				}
@@ -120,8 +123,8 @@ namespace StyleMacros
 				// The name is read outside the try block, so a missing name attribute throws to
 				// the caller.
 				item.Name = node.Attributes["name"].Value;
-				// A missing or malformed attribute stops the parsing here. Fields not yet read
-				// keep their defaults, and the item is still returned.
+				// A missing or malformed attribute stops the parsing here, and the item is
+				// reported by its name.
 				try {
 					item.Foreground = System.Drawing.ColorTranslator.FromHtml(node.Attributes["foreground"].Value);
 					item.Background = System.Drawing.ColorTranslator.FromHtml(node.Attributes["background"].Value);
@@ -129,6 +132,7 @@ namespace StyleMacros
 				} catch (Exception ex) {
 					ProjectData.SetProjectError(ex);
 					ProjectData.ClearProjectError();
+					throw new FormatException("The colours of " + item.Name + " cannot be read: " + ex.Message, ex);
 				}
 				
 				return item;
@@ -203,16 +207,14 @@ namespace StyleMacros
 			public static StyleSchema DeSerializeFromXml(XmlNode node)
 			{
 				// The name attribute is required and throws if absent. A failure inside the try
-				// block leaves a partly filled schema, where Font may be null and only the items
-				// parsed so far are kept.
+				// block is reported with the style's name, and no partly filled schema is returned.
 				StyleSchema schema = new StyleSchema(node.Attributes["name"].Value);
 				
 				try {
 					XmlNode fontNode = node.SelectSingleNode("Font");
-					// The size is parsed with the current culture, just as it is written. A file
-					// saved as "10,5" under one culture may fail to parse or give a different
-					// number under another.
-					schema.Font = new System.Drawing.Font(fontNode.Attributes["family"].Value, float.Parse(fontNode.Attributes["size"].Value));
+					// The size is parsed with the invariant culture, just as it is written, so a
+					// file reads the same under every culture.
+					schema.Font = new System.Drawing.Font(fontNode.Attributes["family"].Value, float.Parse(fontNode.Attributes["size"].Value, CultureInfo.InvariantCulture));
 					XmlNodeList itemNodes = node.SelectNodes("FontColorItems/FontColorItem");
 					foreach (XmlNode itemNode in itemNodes) {
 						schema.StyleItems.Add(StyleItem.DeSerializeFromXml(itemNode));
@@ -220,6 +222,7 @@ namespace StyleMacros
 				} catch (Exception ex) {
 					ProjectData.SetProjectError(ex);
 					ProjectData.ClearProjectError();
+					throw new FormatException("The font and colours of " + schema.Name + " cannot be read: " + ex.Message, ex);
 				}
 				
 				return schema;
@@ -232,7 +235,7 @@ namespace StyleMacros
 				writer.WriteAttributeString("family", Font.FontFamily.Name);
 				// The character set is always written as "0" and is never read back.
 				writer.WriteAttributeString("characterSet", "0");
-				writer.WriteAttributeString("size", Font.Size.ToString());
+				writer.WriteAttributeString("size", Font.Size.ToString(CultureInfo.InvariantCulture));
 				writer.WriteEndElement();
 				
 				writer.WriteStartElement("FontColorItems");
