@@ -43,6 +43,7 @@ Public Module StyleManager
             If dlg.ShowDialog(owner) = DialogResult.OK Then
                 Dim filename As String = dlg.FileName
                 Dim schema As StyleSchema = StyleSchema.DeSerializeFromFile(filename)
+                If schema Is Nothing Then Throw New FormatException(filename & " holds no Styles/Style element.")
                 schema.ApplyToApplication()
                 MsgBox("Load Finish")
             End If
@@ -82,8 +83,8 @@ Public Module StyleManager
             ' The name attribute is read outside the Try, so a Style element without it throws to
             ' the caller.
             Dim style As New StyleSchema(node.Attributes("name").Value)
-            ' Any failure here ends parsing silently. A missing or malformed Font element also
-            ' skips every item, because the font is read first.
+            ' Any failure here ends parsing and is reported with the style's name. A missing or
+            ' malformed Font element also skips every item, because the font is read first.
             Try
                 Dim f As XmlNode = node.SelectSingleNode("Font")
                 style.Font = New Font(f.Attributes("family").Value, Single.Parse(f.Attributes("size").Value))
@@ -91,7 +92,8 @@ Public Module StyleManager
                 For Each n As XmlNode In fonts
                     style.StyleItems.Add(StyleItem.DeSerializeFromXml(n))
                 Next
-            Catch
+            Catch ex As Exception
+                Throw New FormatException("The font and colours of " & style.Name & " cannot be read: " & ex.Message, ex)
             End Try
             Return style
         End Function
@@ -243,14 +245,14 @@ Public Module StyleManager
         Public Shared Function DeSerializeFromXml(ByVal node As XmlNode) As StyleItem
             Dim item As New StyleItem
             item.Name = node.Attributes("name").Value
-            ' The first bad attribute stops parsing, and the remaining values stay at their
-            ' defaults: Color.Empty and False.
+            ' The first bad attribute stops parsing, and the item is reported by its name.
             Try
                 item.Foreground = ColorTranslator.FromHtml(node.Attributes("foreground").Value)
                 item.Background = ColorTranslator.FromHtml(node.Attributes("background").Value)
                 ' Boolean.Parse accepts the True/False text that Bold.ToString() writes.
                 item.Bold = Boolean.Parse(node.Attributes("bold").Value)
-            Catch
+            Catch ex As Exception
+                Throw New FormatException("The colours of " & item.Name & " cannot be read: " & ex.Message, ex)
             End Try
             Return item
         End Function
