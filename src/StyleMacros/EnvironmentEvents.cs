@@ -33,15 +33,7 @@ namespace StyleMacros
 			// setter in this class, so only one assignment runs at a time.
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				// This runs before the new value replaces the old one, so the old source is still
-				// reachable here.
-				if (_DTEEvents != null) {
-				}
-				
 				_DTEEvents = value;
-				// This runs after the assignment, so only the new source is reachable here.
-				if (_DTEEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -58,12 +50,7 @@ namespace StyleMacros
 			get { return _DocumentEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_DocumentEvents != null) {
-				}
-				
 				_DocumentEvents = value;
-				if (_DocumentEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -80,12 +67,7 @@ namespace StyleMacros
 			get { return _WindowEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_WindowEvents != null) {
-				}
-				
 				_WindowEvents = value;
-				if (_WindowEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -99,12 +81,7 @@ namespace StyleMacros
 			get { return _TaskListEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_TaskListEvents != null) {
-				}
-				
 				_TaskListEvents = value;
-				if (_TaskListEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -118,12 +95,7 @@ namespace StyleMacros
 			get { return _FindEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_FindEvents != null) {
-				}
-				
 				_FindEvents = value;
-				if (_FindEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -137,12 +109,7 @@ namespace StyleMacros
 			get { return _OutputWindowEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_OutputWindowEvents != null) {
-				}
-				
 				_OutputWindowEvents = value;
-				if (_OutputWindowEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -156,12 +123,7 @@ namespace StyleMacros
 			get { return _SelectionEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_SelectionEvents != null) {
-				}
-				
 				_SelectionEvents = value;
-				if (_SelectionEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -175,12 +137,7 @@ namespace StyleMacros
 			get { return _BuildEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_BuildEvents != null) {
-				}
-				
 				_BuildEvents = value;
-				if (_BuildEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -194,12 +151,7 @@ namespace StyleMacros
 			get { return _SolutionEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_SolutionEvents != null) {
-				}
-				
 				_SolutionEvents = value;
-				if (_SolutionEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -217,12 +169,7 @@ namespace StyleMacros
 			get { return _SolutionItemsEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_SolutionItemsEvents != null) {
-				}
-				
 				_SolutionItemsEvents = value;
-				if (_SolutionItemsEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -240,12 +187,7 @@ namespace StyleMacros
 			get { return _MiscFilesEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_MiscFilesEvents != null) {
-				}
-				
 				_MiscFilesEvents = value;
-				if (_MiscFilesEvents != null) {
-				}
 			}
 		}
 		#endregion
@@ -262,12 +204,7 @@ namespace StyleMacros
 			get { return _DebuggerEvents; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_DebuggerEvents != null) {
-				}
-				
 				_DebuggerEvents = value;
-				if (_DebuggerEvents != null) {
-				}
 			}
 		}
 		#endregion

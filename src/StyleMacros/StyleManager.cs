@@ -15,7 +15,7 @@ namespace StyleMacros
 	[StandardModule()]
 	public sealed class StyleManager
 	{
-		static void InitFileDialog(ref FileDialog fileDialog)
+		static void InitFileDialog(FileDialog fileDialog)
 		{
 			// Both dialogs share this filter. The first entry, *.vss7, is the default file type.
 			fileDialog.Filter = "Visual Studio 2003 style(*.vss7)|*.vss7|All files (*.*)|*.*";
@@ -30,23 +30,18 @@ namespace StyleMacros
 				// WinWrapper makes the IDE main window the owner of the dialog.
 				WinWrapper parentWnd = new WinWrapper();
 				
-				SaveFileDialog SaveFileDialog1 = new SaveFileDialog();
-				FileDialog _with1 = SaveFileDialog1;
-				InitFileDialog(ref _with1);
+				SaveFileDialog saveFileDialog = new SaveFileDialog();
+				InitFileDialog(saveFileDialog);
 				
-				_with1.Title = "Save Style Settings";
-				if (SaveFileDialog1.ShowDialog(parentWnd) == DialogResult.OK) {
+				saveFileDialog.Title = "Save Style Settings";
+				if (saveFileDialog.ShowDialog(parentWnd) == DialogResult.OK) {
 					var currentStyle = StyleManager.StyleSchema.DeSerializeFromApplication();
-					string FileName = SaveFileDialog1.FileName;
-					currentStyle.SaveToFile(FileName);
+					string fileName = saveFileDialog.FileName;
+					currentStyle.SaveToFile(fileName);
 					Interaction.MsgBox("Save Finish");
 				}
 			} catch (Exception ex) {
-				ProjectData.SetProjectError(ex);
-				Exception e = ex;
-				
-				Interaction.MsgBox(e.Message);
-				ProjectData.ClearProjectError();
+				Interaction.MsgBox(ex.Message);
 			}
 		}
 		
@@ -59,27 +54,22 @@ namespace StyleMacros
 			try {
 				WinWrapper parentWnd = new WinWrapper();
 				
-				OpenFileDialog LoadFileDialog = new OpenFileDialog();
-				FileDialog _with2 = LoadFileDialog;
-				InitFileDialog(ref _with2);
-				_with2.Title = "Open Style Settings";
-				if (LoadFileDialog.ShowDialog(parentWnd) == DialogResult.OK) {
-					string FileName = LoadFileDialog.FileName;
-					var styles = StyleManager.StyleSchema.DeSerializeFromFile(FileName);
+				OpenFileDialog openFileDialog = new OpenFileDialog();
+				InitFileDialog(openFileDialog);
+				openFileDialog.Title = "Open Style Settings";
+				if (openFileDialog.ShowDialog(parentWnd) == DialogResult.OK) {
+					string fileName = openFileDialog.FileName;
+					var styles = StyleManager.StyleSchema.DeSerializeFromFile(fileName);
 					if (styles == null)
-						throw new FormatException(FileName + " holds no Styles/Style element.");
+						throw new FormatException(fileName + " holds no Styles/Style element.");
 					styles.ApplyToApplication();
 					Interaction.MsgBox("Load Finish");
 				}
 			} catch (Exception ex) {
-				ProjectData.SetProjectError(ex);
-				Exception e = ex;
-				
-				Interaction.MsgBox(e.Message);
-				ProjectData.ClearProjectError();
+				Interaction.MsgBox(ex.Message);
 			}
 		}
-		#region StyeItem
+		#region StyleItem
 		
 		public class StyleItem
 		{
@@ -130,8 +120,6 @@ namespace StyleMacros
 					item.Background = System.Drawing.ColorTranslator.FromHtml(node.Attributes["background"].Value);
 					item.Bold = bool.Parse(node.Attributes["bold"].Value);
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					ProjectData.ClearProjectError();
 					throw new FormatException("The colours of " + item.Name + " cannot be read: " + ex.Message, ex);
 				}
 				
@@ -152,7 +140,7 @@ namespace StyleMacros
 		
 		#endregion
 		
-		#region StyeItemCollectoin
+		#region StyleItemCollection
 		
 		public class StyleItemCollection : CollectionBase
 		{
@@ -220,8 +208,6 @@ namespace StyleMacros
 						schema.StyleItems.Add(StyleItem.DeSerializeFromXml(itemNode));
 					}
 				} catch (Exception ex) {
-					ProjectData.SetProjectError(ex);
-					ProjectData.ClearProjectError();
 					throw new FormatException("The font and colours of " + schema.Name + " cannot be read: " + ex.Message, ex);
 				}
 				
@@ -260,7 +246,6 @@ namespace StyleMacros
 					document.Load(filename);
 					var node = document.SelectSingleNode("Styles/Style");
 					if (node != null)
-						
 						return DeSerializeFromXml(node);
 				}
 				
@@ -269,7 +254,7 @@ namespace StyleMacros
 			public void SaveToFile(string filename)
 			{
 				// An empty name writes nothing and raises no error.
-				if ((filename != "")) {
+				if (filename != "") {
 					var writer = new XmlTextWriter(filename, System.Text.Encoding.UTF8);
 					// Passing true writes standalone="yes" in the XML declaration.
 					writer.WriteStartDocument(true);
@@ -291,12 +276,12 @@ namespace StyleMacros
 				currentProperty = properties.Item("FontSize");
 				currentProperty.Value = this.Font.Size;
 				
-				Property font_colorItems = properties.Item("FontsAndColorsItems");
+				Property fontColorItems = properties.Item("FontsAndColorsItems");
 				
 				foreach (StyleItem item in _styleItems) {
 					// Each item is looked up by its saved name. When the lookup gives null, the
 					// item is skipped and the rest are still applied.
-					var target = (ColorableItems)NewLateBinding.LateIndexGet(font_colorItems.Object, new object[] {item.Name}, null);
+					var target = (ColorableItems)NewLateBinding.LateIndexGet(fontColorItems.Object, new object[] {item.Name}, null);
 					if (target != null) {
 						// ToOle returns an int. Convert.ToUInt32 throws for negative results.
 						target.Foreground = Convert.ToUInt32(System.Drawing.ColorTranslator.ToOle(item.Foreground));
@@ -337,9 +322,7 @@ namespace StyleMacros
 			/// </summary>
 			public virtual IntPtr Handle {
 				get {
-					IntPtr functionReturnValue = _ApplicationObjects.DTE.MainWindow.HWnd;
-					
-					return functionReturnValue;
+					return _ApplicationObjects.DTE.MainWindow.HWnd;
 				}
 			}
 		}

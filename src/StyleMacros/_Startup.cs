@@ -2,7 +2,6 @@ using System;
 using Microsoft.Vsa;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using EnvDTE;
 
@@ -56,7 +55,7 @@ namespace StyleMacros
 		public void PushVBHostIntoLibrary()
 		{
 			m_VBHost = new HostServices();
-			HostServices.VBHost = (IVbHost) this;
+			HostServices.VBHost = this;
 		}
 
 
@@ -134,67 +133,67 @@ namespace StyleMacros
 		public void Startup()
 		{
 			StartupHelper();
-			object anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "DTEEvents"));
-			if (anon != null) {
-				EnvironmentEvents.DTEEvents = (DTEEvents) anon;
-				// Clearing anon means the next lookup starts from null, so an earlier source is
+			object eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "DTEEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.DTEEvents = (DTEEvents) eventSource;
+				// Clearing eventSource means the next lookup starts from null, so an earlier source is
 				// never assigned to the wrong holder.
-				anon = null;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "DocumentEvents"));
-			if (anon != null) {
-				EnvironmentEvents.DocumentEvents = (DocumentEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "DocumentEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.DocumentEvents = (DocumentEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "WindowEvents"));
-			if (anon != null) {
-				EnvironmentEvents.WindowEvents = (WindowEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "WindowEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.WindowEvents = (WindowEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "TaskListEvents"));
-			if (anon != null) {
-				EnvironmentEvents.TaskListEvents = (TaskListEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "TaskListEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.TaskListEvents = (TaskListEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "FindEvents"));
-			if (anon != null) {
-				EnvironmentEvents.FindEvents = (FindEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "FindEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.FindEvents = (FindEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "OutputWindowEvents"));
-			if (anon != null) {
-				EnvironmentEvents.OutputWindowEvents = (OutputWindowEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "OutputWindowEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.OutputWindowEvents = (OutputWindowEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "SelectionEvents"));
-			if (anon != null) {
-				EnvironmentEvents.SelectionEvents = (SelectionEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "SelectionEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.SelectionEvents = (SelectionEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "BuildEvents"));
-			if (anon != null) {
-				EnvironmentEvents.BuildEvents = (BuildEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "BuildEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.BuildEvents = (BuildEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "SolutionEvents"));
-			if (anon != null) {
-				EnvironmentEvents.SolutionEvents = (SolutionEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "SolutionEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.SolutionEvents = (SolutionEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "SolutionItemsEvents"));
-			if (anon != null) {
-				EnvironmentEvents.SolutionItemsEvents = (ProjectItemsEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "SolutionItemsEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.SolutionItemsEvents = (ProjectItemsEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "MiscFilesEvents"));
-			if (anon != null) {
-				EnvironmentEvents.MiscFilesEvents = (ProjectItemsEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "MiscFilesEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.MiscFilesEvents = (ProjectItemsEvents) eventSource;
+				eventSource = null;
 			}
-			anon = RuntimeHelpers.GetObjectValue(m_pSite.GetEventSourceInstance("EnvironmentEvents", "DebuggerEvents"));
-			if (anon != null) {
-				EnvironmentEvents.DebuggerEvents = (DebuggerEvents) anon;
-				anon = null;
+			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "DebuggerEvents");
+			if (eventSource != null) {
+				EnvironmentEvents.DebuggerEvents = (DebuggerEvents) eventSource;
+				eventSource = null;
 			}
 			// The DTE is fetched after the event sources. StyleManager reads it through
 			// _ApplicationObjects, so the style macros need Startup to have run.

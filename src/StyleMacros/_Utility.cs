@@ -1,7 +1,6 @@
 using System;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 
 namespace StyleMacros
@@ -19,8 +18,8 @@ namespace StyleMacros
 		/// </summary>
 		private static void ReleaseIfComObject(object o)
 		{
-			if (Marshal.IsComObject(RuntimeHelpers.GetObjectValue(o)))
-				Marshal.ReleaseComObject(RuntimeHelpers.GetObjectValue(o));
+			if (Marshal.IsComObject(o))
+				Marshal.ReleaseComObject(o);
 		}
 		/// <summary>
 		/// Any exception from the release is caught and dropped. Shutdown can therefore call this
@@ -29,11 +28,8 @@ namespace StyleMacros
 		public static void ReleaseObject(object o)
 		{
 			try {
-				ReleaseIfComObject(RuntimeHelpers.GetObjectValue(o));
-			} catch (Exception ex) {
-				ProjectData.SetProjectError(ex);
-				Exception exc = ex;
-				ProjectData.ClearProjectError();
+				ReleaseIfComObject(o);
+			} catch (Exception) {
 			}
 		}
 	}
