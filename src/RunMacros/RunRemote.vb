@@ -25,13 +25,11 @@ Public Module RunRemote
     Private Const logWaitMinutes As Integer = 120
 
     Sub remote_build()
-        Dim newswitch As String
-        newswitch = switchBuild : run_remote_devenv(newswitch)
+        run_remote_devenv(switchBuild)
     End Sub
 
     Sub remote_rebuild()
-        Dim newswitch As String
-        newswitch = switchReBuild : run_remote_devenv(newswitch)
+        run_remote_devenv(switchReBuild)
     End Sub
 
     Private Sub run_remote_devenv(ByRef switch As String)

@@ -51,14 +51,14 @@ Public Class _Startup
 
         ' Registering this object as VBHost makes MsgBox and other runtime dialogs read their
         ' owner window and default title from GetParentWindow and GetWindowTitle.
-        Microsoft.VisualBasic.CompilerServices.HostServices.VBHost = CType(Me, Microsoft.VisualBasic.CompilerServices.IVbHost)
+        Microsoft.VisualBasic.CompilerServices.HostServices.VBHost = Me
     End Sub
 
     Public Function GetParentWindow() As System.Windows.Forms.IWin32Window Implements IVbHost.GetParentWindow
         ' A zero handle yields no owner window, so dialogs are shown unowned rather than parented
         ' to a null handle.
         If m_Handle.Equals(IntPtr.Zero) Then Return Nothing
-        Return CType(Me, IWin32Window)
+        Return Me
     End Function
 
     Public Function GetWindowTitle() As String Implements IVbHost.GetWindowTitle

@@ -8,10 +8,10 @@ Namespace Samples
         ' By default, this code sample will set the Dev7 text editor
         ' to correspond to the "Standard" sized fonts on the display.
         Public Sub UpdateTextEditorFontSizeToMatchDisplayProperties()
-            Dim fonts As System.Drawing.Font = System.Windows.Forms.SystemInformation.MenuFont
+            Dim menuFont As System.Drawing.Font = System.Windows.Forms.SystemInformation.MenuFont
             ' GetHeight is in pixels and CInt rounds to the nearest integer. For example, a menu
             ' font 15.96 px high gives 12.96, which is set as size 13.
-            Dim newFontSize As Integer = CInt(fonts.GetHeight - minimumSupportedEditorSize)
+            Dim newFontSize As Integer = CInt(menuFont.GetHeight - minimumSupportedEditorSize)
 
             Dim fontProperties As EnvDTE.Properties
             Dim [property] As EnvDTE.Property

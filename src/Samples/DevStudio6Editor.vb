@@ -424,7 +424,7 @@ Public Module DevStudio6Editor
                             ' Strip /n.
                             tmpStr = Left(tmpStr, Len(tmpStr) - 2)
                             myselection = _ApplicationObjects.DTE.ActiveDocument.Selection
-                            myselection.Text = tmpStr & Chr(10)
+                            myselection.Text = tmpStr & vbLf
 
                         Loop Until InStr(tmpStr, "-->") <> 0
                     End If
@@ -852,7 +852,7 @@ Public Module DevStudio6Editor
         ' completionWords is a space-separated list that begins and ends with a space, such as "
         ' foo bar ". The duplicate test compares case-insensitively, so "Foo" is not added after
         ' "foo".
-        If InStr(1, completionWords, " " & word & " ", 1) <> 0 Then Exit Sub
+        If InStr(1, completionWords, " " & word & " ", vbTextCompare) <> 0 Then Exit Sub
         If word <> " " Then completionWords = completionWords & word & " "
     End Sub
 
@@ -894,7 +894,7 @@ Public Module DevStudio6Editor
         Dim x As Integer
         Dim k As Integer
         Dim regularExp As String
-        Dim selectAll As Boolean
+        Dim firstMatch As Boolean
 
         ' Initialize
         previousSelection = word
@@ -912,17 +912,17 @@ Public Module DevStudio6Editor
         regularExp = "[^a-zA-Z0-9]" & word & "[a-zA-Z0-9_]+"
 
         ' ex. This loop will stop after returning to the line you started on
-        selectAll = True
+        firstMatch = True
         sel.StartOfDocument()
         ' The pattern includes the character before the word, so a word at the very start of the
         ' document is not found. Characters in word act as pattern syntax. FindText wraps around
         ' the document, so the first hit's position is recorded and the loop stops when that hit
         ' comes up again.
         Do While sel.FindText(regularExp, vsFindOptions.vsFindOptionsRegularExpression)
-            If selectAll = True Then
+            If firstMatch = True Then
                 i = sel.TopLine
                 x = sel.CurrentColumn
-                selectAll = False
+                firstMatch = False
             ElseIf i = sel.TopLine And x = sel.CurrentColumn Then
                 Exit Do
             End If

@@ -158,78 +158,76 @@ Public Module MakeAddin
 
             Dim strModuleCode As String = objTextDocument.StartPoint.CreateEditPoint().GetText(objTextDocument.EndPoint)
 
-            If True Then
-                Dim item As ProjectItem = DTE.ItemOperations.AddNewItem("Visual Basic Items\Module", macroProjItems.Name & ".vb")
+            Dim item As ProjectItem = DTE.ItemOperations.AddNewItem("Visual Basic Items\Module", macroProjItems.Name & ".vb")
 
-                Dim module1Document As TextDocument = CType(item.Document.Object("TextDocument"), TextDocument)
-                ' The template text is removed so that only the copied macro code remains.
-                module1Document.Selection.SelectAll()
-                Dim objSelection As TextSelection = module1Document.Selection
-                objSelection.Delete()
-                ' EnvironmentEvents is copied without the Option Strict Off line; every other
-                ' module gets it.
-                If macroProjItems.Name <> "EnvironmentEvents" Then
-                    objSelection.Insert("Option Strict Off" & vbLf, vsInsertFlags.vsInsertFlagsCollapseToEnd)
-                End If
-                objSelection.Insert(strModuleCode, vsInsertFlags.vsInsertFlagsCollapseToEnd)
-
-                Dim objNewCodeModel As FileCodeModel = item.FileCodeModel
-                ' Requires a top-level type in the copied code named exactly like the macro item.
-                ' Otherwise this throws, and nothing here catches it.
-                Dim objProjCodeElem As CodeElement = objNewCodeModel.CodeElements.Item(macroProjItems.Name)
-                Dim obJCMElem As CodeElement
-                'Store a DTE field in the new module...
-                objSelection = module1Document.Selection
-                ' The caret goes to the end of the type's declaration line, so the field becomes
-                ' its first member.
-                objSelection.MoveToPoint(objProjCodeElem.GetStartPoint(EnvDTE.vsCMPart.vsCMPartWhole))
-                objSelection.EndOfLine()
-
-                'If the type named like the item is a class...
-                If objProjCodeElem.Kind = vsCMElement.vsCMElementClass Then
-                    objSelection.Insert(vbLf & vbTab & "public shared DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)
-                Else
-                    objSelection.Insert(vbLf & vbTab & "public Dim DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)
-                End If
-
-                'Now go through each item in the new module, looking for functions that can
-                'be called as commands
-                For Each obJCMElem In CType(objProjCodeElem, CodeType).Members
-                    If obJCMElem.Kind = vsCMElement.vsCMElementFunction Then
-                        Dim codeFunc As CodeFunction = CType(obJCMElem, CodeFunction)
-
-                        ' Only public functions whose parameters are all optional strings become
-                        ' commands; all other members are left uncopied as commands.
-                        If IsMacroCallableFunction(codeFunc) = True Then
-                            Dim strAddInCallName As String
-                            ' The name the environment passes to Exec and QueryStatus, built from
-                            ' the short name registered in OnConnection. For example, project
-                            ' "MyAddin" and function "Run" give "MyAddin.Connect.Run".
-                            strAddInCallName = addinProject.Name & ".Connect." & codeFunc.Name
-
-                            'Add Exec code
-                            strExecCode = strExecCode & "If commandName = """ & strAddInCallName & """ Then" & vbLf
-                            strExecCode = strExecCode + "handled = True" & vbLf
-                            ' DTE is set before every call because the copied code reaches the
-                            ' environment only through this field.
-                            strExecCode = strExecCode & macroProjItems.Name & ".DTE = _applicationObject" & vbLf
-                            strExecCode = strExecCode & macroProjItems.Name & "." & codeFunc.Name & "()" & vbLf
-                            ' Exit Sub stops later command blocks from also being tested once one
-                            ' has matched.
-                            strExecCode = strExecCode + "Exit Sub" & vbLf & "End If" & vbLf
-
-                            'Add Status code
-                            strQueryStatusCode = strQueryStatusCode & "If commandName = """ & strAddInCallName & """Then" & vbLf
-                            strQueryStatusCode = strQueryStatusCode & "status = CType(vsCommandStatus.vsCommandStatusEnabled + vsCommandStatus.vsCommandStatusSupported, vsCommandStatus)" & vbLf & "End If" & vbLf
-
-                            'Add OnConnection code
-                            strOnConnectionCode = strOnConnectionCode & "CommandObj = _applicationObject.Commands.AddNamedCommand(objAddIn, """ & codeFunc.Name & """, """ & codeFunc.Name & """, ""TODO: Enter your command description"", True, 59, Nothing, 1 + 2)  '1+2 == vsCommandStatusSupported+vsCommandStatusEnabled" & vbLf
-                            strOnConnectionCode = strOnConnectionCode & "CommandObj.AddControl(objCommandBar)" & vbLf
-
-                        End If
-                    End If
-                Next
+            Dim module1Document As TextDocument = CType(item.Document.Object("TextDocument"), TextDocument)
+            ' The template text is removed so that only the copied macro code remains.
+            module1Document.Selection.SelectAll()
+            Dim objSelection As TextSelection = module1Document.Selection
+            objSelection.Delete()
+            ' EnvironmentEvents is copied without the Option Strict Off line; every other
+            ' module gets it.
+            If macroProjItems.Name <> "EnvironmentEvents" Then
+                objSelection.Insert("Option Strict Off" & vbLf, vsInsertFlags.vsInsertFlagsCollapseToEnd)
             End If
+            objSelection.Insert(strModuleCode, vsInsertFlags.vsInsertFlagsCollapseToEnd)
+
+            Dim objNewCodeModel As FileCodeModel = item.FileCodeModel
+            ' Requires a top-level type in the copied code named exactly like the macro item.
+            ' Otherwise this throws, and nothing here catches it.
+            Dim objProjCodeElem As CodeElement = objNewCodeModel.CodeElements.Item(macroProjItems.Name)
+            Dim objCMElem As CodeElement
+            'Store a DTE field in the new module...
+            objSelection = module1Document.Selection
+            ' The caret goes to the end of the type's declaration line, so the field becomes
+            ' its first member.
+            objSelection.MoveToPoint(objProjCodeElem.GetStartPoint(EnvDTE.vsCMPart.vsCMPartWhole))
+            objSelection.EndOfLine()
+
+            'If the type named like the item is a class...
+            If objProjCodeElem.Kind = vsCMElement.vsCMElementClass Then
+                objSelection.Insert(vbLf & vbTab & "public shared DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)
+            Else
+                objSelection.Insert(vbLf & vbTab & "public Dim DTE as EnvDTE80.DTE2", vsInsertFlags.vsInsertFlagsCollapseToEnd)
+            End If
+
+            'Now go through each item in the new module, looking for functions that can
+            'be called as commands
+            For Each objCMElem In CType(objProjCodeElem, CodeType).Members
+                If objCMElem.Kind = vsCMElement.vsCMElementFunction Then
+                    Dim codeFunc As CodeFunction = CType(objCMElem, CodeFunction)
+
+                    ' Only public functions whose parameters are all optional strings become
+                    ' commands; all other members are left uncopied as commands.
+                    If IsMacroCallableFunction(codeFunc) = True Then
+                        Dim strAddInCallName As String
+                        ' The name the environment passes to Exec and QueryStatus, built from
+                        ' the short name registered in OnConnection. For example, project
+                        ' "MyAddin" and function "Run" give "MyAddin.Connect.Run".
+                        strAddInCallName = addinProject.Name & ".Connect." & codeFunc.Name
+
+                        'Add Exec code
+                        strExecCode = strExecCode & "If commandName = """ & strAddInCallName & """ Then" & vbLf
+                        strExecCode = strExecCode + "handled = True" & vbLf
+                        ' DTE is set before every call because the copied code reaches the
+                        ' environment only through this field.
+                        strExecCode = strExecCode & macroProjItems.Name & ".DTE = _applicationObject" & vbLf
+                        strExecCode = strExecCode & macroProjItems.Name & "." & codeFunc.Name & "()" & vbLf
+                        ' Exit Sub stops later command blocks from also being tested once one
+                        ' has matched.
+                        strExecCode = strExecCode + "Exit Sub" & vbLf & "End If" & vbLf
+
+                        'Add Status code
+                        strQueryStatusCode = strQueryStatusCode & "If commandName = """ & strAddInCallName & """Then" & vbLf
+                        strQueryStatusCode = strQueryStatusCode & "status = CType(vsCommandStatus.vsCommandStatusEnabled + vsCommandStatus.vsCommandStatusSupported, vsCommandStatus)" & vbLf & "End If" & vbLf
+
+                        'Add OnConnection code
+                        strOnConnectionCode = strOnConnectionCode & "CommandObj = _applicationObject.Commands.AddNamedCommand(objAddIn, """ & codeFunc.Name & """, """ & codeFunc.Name & """, ""TODO: Enter your command description"", True, 59, Nothing, 1 + 2)  '1+2 == vsCommandStatusSupported+vsCommandStatusEnabled" & vbLf
+                        strOnConnectionCode = strOnConnectionCode & "CommandObj.AddControl(objCommandBar)" & vbLf
+
+                    End If
+                End If
+            Next
         Next
 
         'Cleanup code

@@ -72,7 +72,7 @@ Public Module Utilities
     Public Sub ListProj()
         ' If this window is the active one, output goes straight to it. Otherwise a named Output
         ' pane is used and cleared first.
-        Dim win As Window = DTE.Windows.Item("{28836128-FC2C-11D2-A433-00C04F72D18A}")
+        Dim win As Window = DTE.Windows.Item(Constants.vsWindowKindCommandWindow)
 
         Dim projects() As Object = DTE.ActiveSolutionProjects
         ' With nothing selected the macro ends quietly. Only the first selected project is listed.
@@ -132,7 +132,7 @@ Public Module Utilities
             Dim theWin As New WinWrapper
 
             Dim filedlg As System.Windows.Forms.FileDialog = New System.Windows.Forms.OpenFileDialog()
-            Dim sysdir, Exename, exepath, pidgin As String
+            Dim sysdir, Exename, exepath, relativePath As String
             sysdir = Environment.SystemDirectory
             ' Keeps everything up to and including the first backslash, so "C:\Windows\system32"
             ' becomes "C:\".
@@ -146,10 +146,10 @@ Public Module Utilities
                 ' "C:\libs" current, "C:\libs\foo.tlb" becomes "foo.tlb". The result is a bare
                 ' file name only when the file lies directly in that directory. This must run
                 ' before the ChDir below changes the current directory.
-                pidgin = Microsoft.VisualBasic.Right(filedlg.FileName, Len(filedlg.FileName) - Len(Environment.CurrentDirectory) - 1)
+                relativePath = Microsoft.VisualBasic.Right(filedlg.FileName, Len(filedlg.FileName) - Len(Environment.CurrentDirectory) - 1)
                 ' Keeps the text before the first dot, so "foo.tlb" gives "foo.dll" and "a.b.tlb"
                 ' gives "a.dll".
-                Exename = Microsoft.VisualBasic.Left(pidgin, InStr(pidgin, ".", CompareMethod.Text) - 1)
+                Exename = Microsoft.VisualBasic.Left(relativePath, InStr(relativePath, ".", CompareMethod.Text) - 1)
                 Exename += ".dll"
                 ' The directory holding devenv.exe, plus PublicAssemblies\, is where the wrapper
                 ' assembly is written.
@@ -237,13 +237,13 @@ Public Module Utilities
     End Sub
 
     Public Sub ListModifiedDocuments()
-        Dim outputWindow As Window = DTE.Windows.Item("{28836128-FC2C-11D2-A433-00C04F72D18A}")
+        Dim commandWindow As Window = DTE.Windows.Item(Constants.vsWindowKindCommandWindow)
 
         ' Late bound, so both the window object and a pane take OutputString and Clear at run
         ' time.
         Dim panel
-        If DTE.ActiveWindow Is outputWindow Then
-            panel = outputWindow.Object
+        If DTE.ActiveWindow Is commandWindow Then
+            panel = commandWindow.Object
         Else
             panel = GetOutputWindowPane("Modified Documents")
             panel.clear()
@@ -326,7 +326,7 @@ Public Module Utilities
 
     Public Sub ListMacroSamples()
         ' Lists two levels below the Macros\Samples node.
-        Dim win As UIHierarchy = DTE.Windows.Item("{07CD18B4-3BA1-11D2-890A-0060083196C6}").Object
+        Dim win As UIHierarchy = DTE.Windows.Item(Constants.vsWindowKindMacroExplorer).Object
 
         Dim hier As UIHierarchyItem = win.GetItem("Macros\Samples")
 

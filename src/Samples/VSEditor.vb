@@ -1114,10 +1114,10 @@ Public Module VSEditor
             If IsPrintableFile(projItem) Then
                 ' The same view identifier is used for the check and the open. Documents already
                 ' open are printed and left open; only documents opened here are closed.
-                If projItem.IsOpen("{7651A703-06E5-11D1-8EBD-00A0C90F26EA}") Then
+                If projItem.IsOpen(Constants.vsViewKindTextView) Then
                     projItem.Document.PrintOut()
                 Else
-                    projItemDoc = projItem.Open("{7651A703-06E5-11D1-8EBD-00A0C90F26EA}").Document
+                    projItemDoc = projItem.Open(Constants.vsViewKindTextView).Document
                     projItemDoc.PrintOut()
                     projItemDoc.Close(vsSaveChanges.vsSaveChangesNo)
                 End If

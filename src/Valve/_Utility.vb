@@ -9,8 +9,7 @@ Public Module _Utility
     ''' Aborts the calling thread, so no code after the call runs.
     ''' </summary>
     Sub StopDebugging()
-        Dim thr As Threading.Thread = Threading.Thread.CurrentThread
-        thr.Abort()
+        Threading.Thread.CurrentThread.Abort()
     End Sub
 #End Region 'Debugging
 
