@@ -148,7 +148,7 @@ Public Module MakeAddin
 
         For Each macroProjItems In objProjectToBeMimiced.ProjectItems
             'Get the code behind it...
-            Const CODE_WINDOW As String = "{7651A701-06E5-11D1-8EBD-00A0C90F26EA}"
+            Const CODE_WINDOW As String = Constants.vsViewKindCode
             ' Each macro item is opened in a code window so its full text can be read.
             Dim objWin As Window = macroProjItems.Open(CODE_WINDOW)
 

@@ -88,8 +88,8 @@ Public Module StyleManager
             Try
                 Dim f As XmlNode = node.SelectSingleNode("Font")
                 style.Font = New Font(f.Attributes("family").Value, Single.Parse(f.Attributes("size").Value))
-                Dim fonts As XmlNodeList = node.SelectNodes("FontColorItems/FontColorItem")
-                For Each n As XmlNode In fonts
+                Dim itemNodes As XmlNodeList = node.SelectNodes("FontColorItems/FontColorItem")
+                For Each n As XmlNode In itemNodes
                     style.StyleItems.Add(StyleItem.DeSerializeFromXml(n))
                 Next
             Catch ex As Exception
