@@ -136,8 +136,8 @@ namespace StyleMacros
 			object eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "DTEEvents");
 			if (eventSource != null) {
 				EnvironmentEvents.DTEEvents = (DTEEvents) eventSource;
-				// Clearing eventSource means the next lookup starts from null, so an earlier source is
-				// never assigned to the wrong holder.
+				// Clearing eventSource means the next lookup starts from null, so an earlier source
+				// is never assigned to the wrong holder.
 				eventSource = null;
 			}
 			eventSource = m_pSite.GetEventSourceInstance("EnvironmentEvents", "DocumentEvents");
