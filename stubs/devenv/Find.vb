@@ -11,12 +11,6 @@ Partial Public Class Find2
     Private syntax As EnvDTE.vsFindPatternSyntax = EnvDTE.vsFindPatternSyntax.vsFindPatternSyntaxLiteral
     Private scope As EnvDTE.vsFindTarget = EnvDTE.vsFindTarget.vsFindTargetCurrentDocument
 
-    ''' <summary>Sets an option of the Find and Replace window, recording it when it changes.</summary>
-    Private Sub Change(Of T)(ByRef field As T, ByVal value As T, ByVal name As String)
-        If Not Object.Equals(field, value) Then Ide.Setting("Find " & name, value)
-        field = value
-    End Sub
-
     ''' <summary>Finds FindWhat with the window's options in the active document, or in its selection:
     ''' a match found there is selected, and a search from that match keeps the first selection.</summary>
     Public Function Execute() As EnvDTE.vsFindResult Implements EnvDTE80.Find2.Execute, EnvDTE.Find.Execute
@@ -102,8 +96,7 @@ Partial Public Class Find2
             Execute()
             Return
         End If
-        If Not shown Then Ide.Setting("Window Find and Replace Visible", True)
-        shown = True
+        Ide.Change(shown, True, "Window Find and Replace Visible")
         If sel Is Nothing Then Return
         Dim b As TextBuffer = sel.Document.Buffer
         Dim s As Integer = sel.Top, e As Integer = sel.Bottom
@@ -119,7 +112,7 @@ Partial Public Class Find2
             Return what
         End Get
         Set(ByVal value As String)
-            Change(what, value, "FindWhat")
+            Ide.Change(what, value, "Find FindWhat")
         End Set
     End Property
 
@@ -128,7 +121,7 @@ Partial Public Class Find2
             Return caseOn
         End Get
         Set(ByVal value As Boolean)
-            Change(caseOn, value, "MatchCase")
+            Ide.Change(caseOn, value, "Find MatchCase")
         End Set
     End Property
 
@@ -137,7 +130,7 @@ Partial Public Class Find2
             Return wordOn
         End Get
         Set(ByVal value As Boolean)
-            Change(wordOn, value, "MatchWholeWord")
+            Ide.Change(wordOn, value, "Find MatchWholeWord")
         End Set
     End Property
 
@@ -146,7 +139,7 @@ Partial Public Class Find2
             Return upOn
         End Get
         Set(ByVal value As Boolean)
-            Change(upOn, value, "Backwards")
+            Ide.Change(upOn, value, "Find Backwards")
         End Set
     End Property
 
@@ -155,7 +148,7 @@ Partial Public Class Find2
             Return syntax
         End Get
         Set(ByVal value As EnvDTE.vsFindPatternSyntax)
-            Change(syntax, value, "PatternSyntax")
+            Ide.Change(syntax, value, "Find PatternSyntax")
         End Set
     End Property
 
@@ -164,7 +157,7 @@ Partial Public Class Find2
             Return scope
         End Get
         Set(ByVal value As EnvDTE.vsFindTarget)
-            Change(scope, value, "Target")
+            Ide.Change(scope, value, "Find Target")
         End Set
     End Property
 

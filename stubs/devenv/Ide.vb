@@ -122,6 +122,12 @@ Public Module Ide
         Settings.Add(name & " = " & Convert.ToString(value, Globalization.CultureInfo.InvariantCulture))
     End Sub
 
+    ''' <summary>Sets an option or window setting, recording it when it changes.</summary>
+    Public Sub Change(Of T)(ByRef field As T, ByVal value As T, ByVal name As String)
+        If Not Object.Equals(field, value) Then Setting(name, value)
+        field = value
+    End Sub
+
     Public Sub Shutdown()
         dialogTimer.Stop()
         Macros.ShutdownAll()

@@ -67,12 +67,6 @@ Public Class Window
         Me.content = content
     End Sub
 
-    ''' <summary>Sets a window setting, recording it when it changes in the run.</summary>
-    Private Sub Change(ByRef field As Boolean, ByVal value As Boolean, ByVal setting As String)
-        If value <> field Then Ide.Setting("Window " & Caption & " " & setting, value)
-        field = value
-    End Sub
-
     Public Sub Activate() Implements EnvDTE.Window.Activate
         Ide.ActiveWindow = Me
     End Sub
@@ -92,7 +86,7 @@ Public Class Window
             Return shown
         End Get
         Set(ByVal value As Boolean)
-            Change(shown, value, "Visible")
+            Ide.Change(shown, value, "Window " & Caption & " Visible")
         End Set
     End Property
 
@@ -102,7 +96,7 @@ Public Class Window
         End Get
         Set(ByVal value As Boolean)
             If DocumentWindow IsNot Nothing Then Throw New InvalidOperationException("A document window cannot auto-hide.")
-            Change(hides, value, "AutoHides")
+            Ide.Change(hides, value, "Window " & Caption & " AutoHides")
         End Set
     End Property
 
@@ -112,7 +106,7 @@ Public Class Window
         End Get
         Set(ByVal value As Boolean)
             If DocumentWindow IsNot Nothing Then Throw New InvalidOperationException("A document window cannot be linked.")
-            Change(links, value, "Linkable")
+            Ide.Change(links, value, "Window " & Caption & " Linkable")
         End Set
     End Property
 
@@ -121,7 +115,7 @@ Public Class Window
             Return floating
         End Get
         Set(ByVal value As Boolean)
-            Change(floating, value, "IsFloating")
+            Ide.Change(floating, value, "Window " & Caption & " IsFloating")
         End Set
     End Property
 
