@@ -1,10 +1,6 @@
 ' Samples' code model macros (doc comments, outlining, function moves, indenting), run through the
 ' IDE stand-in.
 Public Class CodeModelTests
-    Private Shared Function Lines(ByVal ParamArray text As String()) As String
-        Return String.Join(vbCrLf, text) & vbCrLf
-    End Function
-
     <Fact>
     Public Sub InsertDocCommentsStubsEachMethodOfTheFirstType()
         StartIde()

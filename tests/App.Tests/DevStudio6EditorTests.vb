@@ -2,44 +2,39 @@
 Public Class DevStudio6EditorTests
     Private Const Macro As String = "Macros.Samples.DevStudio6Editor."
 
-    ''' <summary>The lines joined, each ending in CR LF.</summary>
-    Private Shared Function L(ByVal ParamArray lines As String()) As String
-        Return String.Join(vbCrLf, lines) & vbCrLf
-    End Function
-
     <Fact>
     Public Sub CommentOutWrapsACppSelectionInABlockComment()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a;", "int b;"))
+        Dim doc = Open("a.cpp", Lines("int a;", "int b;"))
         Run("Edit.GoTo 2")
         Run("Edit.LineEndExtend")
         Run(Macro & "CommentOut")
-        Assert.Equal(L("int a;", "/*int b;*/"), Text(doc))
+        Assert.Equal(Lines("int a;", "/*int b;*/"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub CommentOutMarksEachLineOfADefSelection()
         StartIde()
-        Dim doc = Open("a.def", L("LIBRARY foo", "EXPORTS", "  Fn1", "  Fn2"))
+        Dim doc = Open("a.def", Lines("LIBRARY foo", "EXPORTS", "  Fn1", "  Fn2"))
         Run("Edit.GoTo 2")
         Run("Edit.LineDownExtend")
         Run(Macro & "CommentOut")
-        Assert.Equal(L("LIBRARY foo", " ; EXPORTS", " ;   Fn1", "  Fn2"), Text(doc))
+        Assert.Equal(Lines("LIBRARY foo", " ; EXPORTS", " ;   Fn1", "  Fn2"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub CommentOutSaysATextFileIsNotRecognized()
         StartIde()
-        Dim doc = Open("a.txt", L("hello"))
+        Dim doc = Open("a.txt", Lines("hello"))
         Run("Edit.LineEndExtend")
         Assert.Contains("because the file type was unrecognized", Shown(Macro & "CommentOut", "OK"))
-        Assert.Equal(L("hello"), Text(doc))
+        Assert.Equal(Lines("hello"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub ToggleCommentStyleSwapsLineAndBlockComments()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a; // first", "/* second */"))
+        Dim doc = Open("a.cpp", Lines("int a; // first", "/* second */"))
         Run("Edit.WordRight")
         Run("Edit.WordRight")
         Run("Edit.WordRight")
@@ -48,20 +43,20 @@ Public Class DevStudio6EditorTests
         Run("Edit.GoTo 2")
         Run("Edit.LineEndExtend")
         Run(Macro & "ToggleCommentStyle")
-        Assert.Equal(L("int a; /* first*/", "//second "), Text(doc))
-        Dim unclosed = Open("b.cpp", L("/* open", "int b;"))
+        Assert.Equal(Lines("int a; /* first*/", "//second "), Text(doc))
+        Dim unclosed = Open("b.cpp", Lines("/* open", "int b;"))
         Run("Edit.LineEndExtend")
         Run(Macro & "ToggleCommentStyle")
-        Assert.Equal(L("//open", "int b;"), Text(unclosed))
+        Assert.Equal(Lines("//open", "int b;"), Text(unclosed))
     End Sub
 
     <Fact>
     Public Sub AddRevisionMarksGoesBelowTheLeadingLineComments()
         StartIde()
-        Dim doc = Open("a.cpp", L("// a.cpp", "// header", "int a;"))
+        Dim doc = Open("a.cpp", Lines("// a.cpp", "// header", "int a;"))
         Run(Macro & "AddRevisionMarks")
         Dim entry As String = vbLf & "/*" & New String("*"c, 35) & vbLf & "  REVISION LOG ENTRY" & vbLf & "  Revision By: ..." & vbLf & "  Revised on (now)" & vbLf & "  Comments: ..." & vbLf & " " & New String("*"c, 35) & "*/" & vbLf
-        Assert.Equal(L("// a.cpp", "// header") & entry & L("int a;"), System.Text.RegularExpressions.Regex.Replace(Text(doc), "Revised on [^\n]+", "Revised on (now)"))
+        Assert.Equal(Lines("// a.cpp", "// header") & entry & Lines("int a;"), System.Text.RegularExpressions.Regex.Replace(Text(doc), "Revised on [^\n]+", "Revised on (now)"))
     End Sub
 
     <Theory>
@@ -69,12 +64,12 @@ Public Class DevStudio6EditorTests
     <InlineData("int Foo (int a, char b);")>
     Public Sub AddFunctionDescriptionListsBothParameters(ByVal prototype As String)
         StartIde()
-        Dim doc = Open("a.cpp", L("int x;", prototype))
+        Dim doc = Open("a.cpp", Lines("int x;", prototype))
         Run("Edit.GoTo 2")
         Run("Edit.LineEndExtend")
         Run(Macro & "AddFunctionDescription")
         Assert.Equal("int x;" & vbCrLf & vbLf & "// Function name   : Foo" & vbLf & "// Description     : " & vbLf & "// Return type     : int " & vbLf &
-            "// Argument        : int a" & vbLf & "// Argument        : char b" & vbLf & vbLf & L(prototype), Text(doc))
+            "// Argument        : int a" & vbLf & "// Argument        : char b" & vbLf & vbLf & Lines(prototype), Text(doc))
     End Sub
 
     <Theory>
@@ -82,47 +77,47 @@ Public Class DevStudio6EditorTests
     <InlineData("ifndefOut", "#ifndef ")>
     Public Sub PoundDefOutWrapsAndIndentsTheSelectedLines(ByVal name As String, ByVal directive As String)
         StartIde()
-        Dim doc = Open("a.cpp", L("if (x) {", "    y();", "}", "int z;"))
+        Dim doc = Open("a.cpp", Lines("if (x) {", "    y();", "}", "int z;"))
         Run("Edit.LineDownExtend")
         Run("Edit.LineDownExtend")
         Run("Edit.LineEndExtend")
         Run(Macro & name, "DEBUG")
-        Assert.Equal(vbLf & directive & "DEBUG" & vbLf & vbTab & "if (x) {" & vbCrLf & vbTab & "    y();" & vbCrLf & vbTab & "}" & vbLf & "#endif //DEBUG" & vbLf & vbCrLf & L("int z;"), Text(doc))
+        Assert.Equal(vbLf & directive & "DEBUG" & vbLf & vbTab & "if (x) {" & vbCrLf & vbTab & "    y();" & vbCrLf & vbTab & "}" & vbLf & "#endif //DEBUG" & vbLf & vbCrLf & Lines("int z;"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub IfdefOutRefusesAnInvalidIdentifier()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a;"))
+        Dim doc = Open("a.cpp", Lines("int a;"))
         Run("Edit.LineEndExtend")
         Assert.Contains("""9bad"" is not a valid C identifier.", Shown(Macro & "ifdefOut", "9bad", "OK"))
-        Assert.Equal(L("int a;"), Text(doc))
+        Assert.Equal(Lines("int a;"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub OneTimeIncludeGuardsAHeader()
         StartIde()
-        Dim doc = Open("foo.h", L("int f();"))
+        Dim doc = Open("foo.h", Lines("int f();"))
         Run(Macro & "OneTimeInclude", "OK")
-        Assert.Equal("#ifndef __FOO_H__" & vbLf & "#define __FOO_H__" & vbLf & L("int f();") & vbLf & "#endif //__FOO_H__", Text(doc))
+        Assert.Equal("#ifndef __FOO_H__" & vbLf & "#define __FOO_H__" & vbLf & Lines("int f();") & vbLf & "#endif //__FOO_H__", Text(doc))
     End Sub
 
     <Fact>
     Public Sub OneTimeIncludeRefusesACppFile()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a;"))
+        Dim doc = Open("a.cpp", Lines("int a;"))
         Assert.Contains("This macro can only be run on .h or .hpp files", Shown(Macro & "OneTimeInclude", "OK"))
-        Assert.Equal(L("int a;"), Text(doc))
+        Assert.Equal(Lines("int a;"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub MultiplePastesPastesTheCopiedTextOnLinesOfItsOwn()
         StartIde()
-        Dim doc = Open("a.txt", L("abc", "x"))
+        Dim doc = Open("a.txt", Lines("abc", "x"))
         Run("Edit.LineEndExtend")
         Run("Edit.Copy")
         Run("Edit.GoTo 2")
         Run(Macro & "MultiplePastes", "3")
-        Assert.Equal(L("abc", "abc" & vbLf & "abc" & vbLf & "abc" & vbLf & "x"), Text(doc))
+        Assert.Equal(Lines("abc", "abc" & vbLf & "abc" & vbLf & "abc" & vbLf & "x"), Text(doc))
     End Sub
 End Class

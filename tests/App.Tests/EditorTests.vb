@@ -10,35 +10,30 @@ Public Class EditorTests
         Assert.Equal("class A" & vbCrLf & "//{" & vbCrLf & "//    int x;" & vbCrLf & "}" & vbCrLf, Text(doc))
     End Sub
 
-    ''' <summary>The lines joined, each ending in CR LF.</summary>
-    Private Shared Function L(ByVal ParamArray lines As String()) As String
-        Return String.Join(vbCrLf, lines) & vbCrLf
-    End Function
-
     <Fact>
     Public Sub CommentRegionUsesTheApostropheInBasic()
         StartIde()
-        Dim doc = Open("a.vb", L("Module M", "    Sub S()", "    End Sub", "End Module"))
+        Dim doc = Open("a.vb", Lines("Module M", "    Sub S()", "    End Sub", "End Module"))
         Run("Edit.GoTo 2")
         Run("Edit.LineDownExtend")
         Run("Macros.Samples.VSEditor.CommentRegion")
-        Assert.Equal(L("Module M", "'    Sub S()", "'    End Sub", "End Module"), Text(doc))
+        Assert.Equal(Lines("Module M", "'    Sub S()", "'    End Sub", "End Module"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub NewCommentLineStartsACommentOnANewLine()
         StartIde()
-        Dim doc = Open("a.cs", L("int x;", "int y;"))
+        Dim doc = Open("a.cs", Lines("int x;", "int y;"))
         Run("Edit.LineEnd")
         Run("Macros.Samples.VSEditor.NewCommentLine")
-        Assert.Equal(L("int x;", "// ", "int y;"), Text(doc))
+        Assert.Equal(Lines("int x;", "// ", "int y;"), Text(doc))
         Assert.Equal(4, doc.TextDocument.TextSelection.CurrentColumn)
     End Sub
 
     <Fact>
     Public Sub TopOfBlockGoesUpPastBlankLinesToTheLessIndentedLine()
         StartIde()
-        Dim doc = Open("a.cs", L("class A", "{", "    void F()", "    {", "        int x;", "", "        int y;", "    }"))
+        Dim doc = Open("a.cs", Lines("class A", "{", "    void F()", "    {", "        int x;", "", "        int y;", "    }"))
         Run("Edit.GoTo 7")
         Run("Macros.Samples.VSEditor.TopOfBlock")
         Assert.Equal(4, doc.TextDocument.TextSelection.CurrentLine)
@@ -48,13 +43,13 @@ Public Class EditorTests
     <Fact>
     Public Sub LineEmUpAlignsTheFirstUnalignedColumnAndReturnsOnAnAlignedBlock()
         StartIde()
-        Dim doc = Open("a.cs", L("class A {", "    int a = 1;", "    string bb = 2;", "    long ccc = 3;", "}"))
+        Dim doc = Open("a.cs", Lines("class A {", "    int a = 1;", "    string bb = 2;", "    long ccc = 3;", "}"))
         Run("Edit.GoTo 5")
         Run("Edit.LineUpExtend")
         Run("Edit.LineUpExtend")
         Run("Edit.LineUpExtend")
         Run("Macros.Samples.VSEditor.LineEmUp")
-        Assert.Equal(L("class A {", "    int    a = 1;", "    string bb = 2;", "    long   ccc = 3;", "}"), Text(doc))
+        Assert.Equal(Lines("class A {", "    int    a = 1;", "    string bb = 2;", "    long   ccc = 3;", "}"), Text(doc))
         ' The third run finds every column aligned; run on a thread of its own so that a run that
         ' never returns fails the test.
         Dim runs As New Threading.Thread(Sub()
@@ -63,36 +58,36 @@ Public Class EditorTests
                                           End Sub) With {.IsBackground = True}
         runs.Start()
         Assert.True(runs.Join(30000), "LineEmUp did not return")
-        Assert.Equal(L("class A {", "    int    a   = 1;", "    string bb  = 2;", "    long   ccc = 3;", "}"), Text(doc))
+        Assert.Equal(Lines("class A {", "    int    a   = 1;", "    string bb  = 2;", "    long   ccc = 3;", "}"), Text(doc))
     End Sub
 
     <Fact>
     Public Sub FixLineEndsTrimsTheLinesAboveTheBottomLine()
         StartIde()
-        Dim doc = Open("a.cpp", L("int a = 1 ;  ", "int b;" & vbTab & " ", "int c;  "))
+        Dim doc = Open("a.cpp", Lines("int a = 1 ;  ", "int b;" & vbTab & " ", "int c;  "))
         Run("Edit.GoTo 1")
         Run("Edit.LineDownExtend")
         Run("Edit.LineDownExtend")
         Run("Macros.Samples.VSEditor.FixLineEnds")
-        Assert.Equal(L("int a = 1;", "int b;", "int c;  "), Text(doc))
+        Assert.Equal(Lines("int a = 1;", "int b;", "int c;  "), Text(doc))
     End Sub
 
     <Fact>
     Public Sub FillCommentParagraphRefillsToTheFillColumn()
         StartIde()
-        Dim doc = Open("a.cs", L("x", "    // one two", "    // three four five six seven eight nine", "    // ten", "y"))
+        Dim doc = Open("a.cs", Lines("x", "    // one two", "    // three four five six seven eight nine", "    // ten", "y"))
         Run("Edit.GoTo 3")
         Run("Macros.Samples.VSEditor.SetFillColumn 30")
         Run("Macros.Samples.VSEditor.FillCommentParagraph")
-        Assert.Equal(L("x", "    // one two three four", "    // five six seven eight ", "    // nine ten", "y"), Text(doc))
+        Assert.Equal(Lines("x", "    // one two three four", "    // five six seven eight ", "    // nine ten", "y"), Text(doc))
         ' A next line whose first word does not fit is filled in its turn.
-        Dim nextLine = Open("b.cs", L("// aaaa bbbb cccc", "// dddddd eeeeee ffffff gggggg", "// h", "y"))
+        Dim nextLine = Open("b.cs", Lines("// aaaa bbbb cccc", "// dddddd eeeeee ffffff gggggg", "// h", "y"))
         Run("Macros.Samples.VSEditor.SetFillColumn 20")
         Run("Macros.Samples.VSEditor.FillCommentParagraph")
-        Assert.Equal(L("// aaaa bbbb cccc", "// dddddd eeeeee ", "// ffffff gggggg h", "y"), Text(nextLine))
+        Assert.Equal(Lines("// aaaa bbbb cccc", "// dddddd eeeeee ", "// ffffff gggggg h", "y"), Text(nextLine))
         ' A word longer than the fill column, and a paragraph that ends the document: run on a
         ' thread of its own so that a run that never returns fails the test.
-        Dim longWord = Open("c.cs", L("x", "// averyveryverylongword", "// bbb ccc ddd eee fff", "y"))
+        Dim longWord = Open("c.cs", Lines("x", "// averyveryverylongword", "// bbb ccc ddd eee fff", "y"))
         Dim atEnd As Devenv.Document = Nothing
         Dim runs As New Threading.Thread(Sub()
                                               Run("Edit.GoTo 2")
@@ -102,16 +97,16 @@ Public Class EditorTests
                                           End Sub) With {.IsBackground = True}
         runs.Start()
         Assert.True(runs.Join(30000), "FillCommentParagraph did not return")
-        Assert.Equal(L("x", "// averyveryverylongword", "// bbb ccc ddd eee ", "// fff", "y"), Text(longWord))
-        Assert.Equal(L("// aaa bbb ccc"), Text(atEnd))
+        Assert.Equal(Lines("x", "// averyveryverylongword", "// bbb ccc ddd eee ", "// fff", "y"), Text(longWord))
+        Assert.Equal(Lines("// aaa bbb ccc"), Text(atEnd))
     End Sub
 
     <Fact>
     Public Sub FillCommentParagraphAsksForTheFillColumnFirst()
         StartIde()
-        Dim doc = Open("a.vb", L("' aaa bbb ccc ddd", "x"))
+        Dim doc = Open("a.vb", Lines("' aaa bbb ccc ddd", "x"))
         Run("Macros.Samples.VSEditor.FillCommentParagraph", "12")
-        Assert.Equal(L("' aaa bbb ", "' ccc ddd", "x"), Text(doc))
+        Assert.Equal(Lines("' aaa bbb ", "' ccc ddd", "x"), Text(doc))
     End Sub
 
     <Theory>

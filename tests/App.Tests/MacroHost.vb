@@ -11,6 +11,11 @@ Public Module MacroHost
         Devenv.Ide.Start()
     End Sub
 
+    ''' <summary>The lines joined, each ending in CR LF.</summary>
+    Public Function Lines(ByVal ParamArray text As String()) As String
+        Return String.Join(vbCrLf, text) & vbCrLf
+    End Function
+
     ''' <summary>Writes a file into the folder and opens it, caret at line 1, column 1.</summary>
     Public Function Open(ByVal name As String, ByVal text As String) As Devenv.Document
         File.WriteAllText(Path.Combine(Folder, name), text)
