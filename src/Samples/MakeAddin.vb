@@ -148,9 +148,8 @@ Public Module MakeAddin
 
         For Each macroProjItems In objProjectToBeMimiced.ProjectItems
             'Get the code behind it...
-            Const CODE_WINDOW As String = Constants.vsViewKindCode
             ' Each macro item is opened in a code window so its full text can be read.
-            Dim objWin As Window = macroProjItems.Open(CODE_WINDOW)
+            Dim objWin As Window = macroProjItems.Open(Constants.vsViewKindCode)
 
             Dim objDocument As Document = objWin.Document
 
